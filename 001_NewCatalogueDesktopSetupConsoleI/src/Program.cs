@@ -1,0 +1,59 @@
+using System;
+using System.Text;
+using System.Runtime.InteropServices;
+using System.Diagnostics;
+using System.IO;
+
+namespace NewCatalogue.Desktop.Setup.ConsoleInstaller
+{
+    internal class Program
+    {
+        private const Int32 CSIDL_COMMON_STARTMENU = 22;
+
+        [DllImport("shell32.dll")]
+        private static extern bool SHGetSpecialFolderPath(
+            IntPtr hwndOwner, [Out] StringBuilder lpszPath, int nFolder, bool fCreate);
+
+        static void Main(string[] args)
+        {
+            UnistallVersion("{22BA2BC3-D4AB-45CD-A447-FA6466DB7FE6}");
+            UnistallVersion("{2C4CC258-BDE0-4399-B6CB-FAB9ECEDB2D6}");
+            UnistallVersion("{7E2E21A3-94F3-46BE-B993-F8312A6EFC14}");
+            UnistallVersion("{B2EF0CA3-791E-4311-A630-1EDED3035D34}");
+            UnistallVersion("{F8095EAF-1B53-4EBE-B658-858F207F958C}");
+        }
+
+        static void UnistallVersion(string productCode)
+        {
+            string arguments = "/X" + productCode + " /qn /norestart";
+            // Any exception, including a missing MsiExec, is swallowed so one failed product code
+            // never stops the remaining ones.
+            try
+            {
+                // Process.Start does not wait for MsiExec to exit and ignores its result, so all
+                // five uninstalls may run at once and the shortcut check can run before the
+                // uninstall finishes.
+                Process.Start("MsiExec.exe", arguments);
+                UninstallInformationAndSupportShortcut();
+            }
+            catch (Exception)
+            {
+            }
+        }
+
+        private static void UninstallInformationAndSupportShortcut()
+        {
+            // 260 characters is the MAX_PATH buffer the shell call expects.
+            StringBuilder path = new StringBuilder(260);
+
+            SHGetSpecialFolderPath(IntPtr.Zero, path, CSIDL_COMMON_STARTMENU, false);
+
+            // The returned path has no trailing separator, so a backslash is prefixed.
+            string settingFilePath = path + @"\Programs\TalnoVia.online Desktop Edition\Information & support.lnk";
+            if (File.Exists(settingFilePath))
+            {
+                File.Delete(settingFilePath);
+            }
+        }
+    }
+}
