@@ -7,7 +7,7 @@ Imports System.IO
  System.ComponentModel.DesignerCategoryAttribute("code"),  _
  XmlTypeAttribute(AnonymousType:=true, [Namespace]:="www.rennodor.de"),  _
  XmlRootAttribute([Namespace]:="www.rennodor.de", IsNullable:=false)>  _
-Public Class COMParameters
+Partial Public Class COMParameters
         
         Private programmnameField As String
         

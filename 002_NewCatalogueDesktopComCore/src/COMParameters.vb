@@ -1,7 +1,7 @@
 Imports System.Xml.Serialization
 Imports NewCatalogue.Desktop.ComCore.COMDataStructures.AllocateCart
 
-Public Class COMParameters
+Partial Public Class COMParameters
     Private _Ziel As String
     Public Property Ziel As String
         Get
@@ -41,14 +41,9 @@ Public Class COMParameters
 #Region "KBA"
     ''' <summary><para>*wechselt alle 3 Jahre (08, 11, 14, 17 ...), Anzeigemöglichkeit für das Jahr der Erstzulassung; wird oft geändert!*</para></summary>
     Public Property Baujahr As String
-    ''' <summary>Mandatory</summary>
-    Public Property CHTyp As String
-    ''' <summary>Begriff nur bei Interessenten üblich</summary>
-    Public Property Erstzulassung As String
     ''' <summary>Begriff nur bei Interessenten üblich</summary>
     Public Property Finanziert As String
     Public Property Modelljahr As String
-    Public Property Tel As String
     ''' <summary>
     ''' Im Rückgabe Dokuemnt false, im Anfrage Dokument true,
     ''' wenn der Bestand nicht aktualisiert werden soll
@@ -63,43 +58,6 @@ Public Class COMParameters
 #End Region
 
 #Region "TecDoc"
-    Public Property Hersteller As String
-    ''' <summary>
-    ''' The numeric vehicle fields and their Specified flags are left out of XML serialisation.
-    ''' They reach the interface data only through COMDataMapper.
-    ''' </summary>
-    <XmlIgnore()>
-    Public Property Hubraum As UInt32
-
-    <XmlIgnore()>
-    Public Property HubraumSpecified As Boolean
-    Public Property KBA As String
-    Public Property Kennz As String
-    Public Property Kunde As String
-    Public Property KundenNr As String
-    Public Property KM_Stand As String
-    <XmlIgnore()>
-    Public Property KTypNr As UInt32
-    <XmlIgnore()>
-    Public Property KTypNrSpecified As Boolean
-    <XmlIgnore()>
-    Public Property KW As UInt32
-    <XmlIgnore()>
-    Public Property KWSpecified As Boolean
-    Public Property MessageId As String
-    Public Property Modell As String
-    Public Property Modelldatum As String
-    Public Property MotorCode As String
-    <XmlIgnore()>
-    Public Property Natcode As UInt64
-    <XmlIgnore()>
-    Public Property NatcodeSpecified As Boolean
-    <XmlIgnore()>
-    Public Property PS As UInt32
-    <XmlIgnore()>
-    Public Property PSSpecified As Boolean
-    Public Property Typ As String
-    Public Property VIN As String
 #End Region
 
 

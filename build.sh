@@ -1,0 +1,16 @@
+#!/usr/bin/env bash
+# Builds every part (net48, served reference assemblies) and runs every test under Mono.
+set -uo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build TelleVioDesktop.slnx -nologo -v q -clp:ErrorsOnly || exit 1
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+tests=$(ls tests/*/bin/Debug/*Tests.dll)
+if [ -z "${DISPLAY:-}" ]; then run=(xvfb-run -a -s "-screen 0 1280x1024x24"); else run=(); fi
+"${run[@]}" mono "$runner" $tests -noappdomain -parallel none | tee /tmp/xunit.out
+status=${PIPESTATUS[0]}
+total=$(grep -oE 'Total: +[0-9]+' /tmp/xunit.out | awk '{s+=$2} END {print s+0}')
+failed=$(grep -oE '(Errors|Failed): +[0-9]+' /tmp/xunit.out | awk '{s+=$2} END {print s+0}')
+echo "tests: $((total - failed)) passed, $failed failed"
+[ "$status" -eq 0 ] && [ "$total" -gt 0 ] && [ "$failed" -eq 0 ]
