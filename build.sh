@@ -4,6 +4,10 @@ set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build TelleVioDesktop.slnx -nologo -v q -clp:ErrorsOnly || exit 1
+mkdir -p stubs/WindowsTools/shell32/bin
+gcc -shared -fPIC -o stubs/WindowsTools/shell32/bin/libshell32.so stubs/WindowsTools/shell32/shell32.c || exit 1
+# the tests' registry (HKLM) lives in a scratch folder, not in Mono's machine store
+export MONO_REGISTRY_PATH=$(mktemp -d)
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 tests=$(ls tests/*/bin/Debug/*Tests.dll)
