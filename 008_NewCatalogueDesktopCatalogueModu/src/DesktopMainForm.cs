@@ -190,7 +190,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
         private void RouteExceptionHandler(string interceptedRoute, Exception exception)
         {
             string caption = Properties.Settings.Default.ApplicationCaption;
-            string message = string.Format(Resources.COMFunctionErrorTemplate, interceptedRoute);
+            string message = string.Format(Properties.Resources.COMFunctionErrorTemplate, interceptedRoute);
 
             Invoke((Action)(() => { MessageBox.Show(message, caption); }));
         }

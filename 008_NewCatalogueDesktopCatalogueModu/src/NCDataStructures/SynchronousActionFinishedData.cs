@@ -1,5 +1,4 @@
 using NewCatalogue.Desktop.Interfaces.DataStructures;
-using NewCatalogue.Desktop.CatalogueModule.NCCommunication.Types;
 
 namespace NewCatalogue.Desktop.CatalogueModule.NCDataStructures
 {

@@ -326,7 +326,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to Proxy server settings tested successfully...
+        ///   Looks up a localized string similar to Proxy server settings test failed..
         /// </summary>
         internal static string L_PROXY_SETTINGS_TEST_FAILED {
             get {

@@ -4,7 +4,6 @@ using System.Linq;
 using EO.WebBrowser;
 using Newtonsoft.Json;
 using System.Text;
-using NewCatalogue.Desktop.CatalogueModule.NCCommunication.Redirection;
 
 namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.NCToDesktop
 {
