@@ -3,16 +3,16 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 dotnet build TelleVioDesktop.slnx -nologo -v q -clp:ErrorsOnly || exit 1
 mkdir -p stubs/WindowsTools/shell32/bin
 gcc -shared -fPIC -o stubs/WindowsTools/shell32/bin/libshell32.so stubs/WindowsTools/shell32/shell32.c || exit 1
-# the tests' registry (HKLM) lives in a scratch folder, not in Mono's machine store
-export MONO_REGISTRY_PATH=$(mktemp -d)
-packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+# the tests' registry (HKLM), home and application data live in scratch folders
+export MONO_REGISTRY_PATH=$(mktemp -d) HOME=$(mktemp -d) XDG_DATA_HOME=$(mktemp -d)
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 tests=$(ls tests/*/bin/Debug/*Tests.dll)
 if [ -z "${DISPLAY:-}" ]; then run=(xvfb-run -a -s "-screen 0 1280x1024x24"); else run=(); fi
-"${run[@]}" mono "$runner" $tests -noappdomain -parallel none | tee /tmp/xunit.out
+"${run[@]}" mono "$runner" $tests -noshadow -parallel none | tee /tmp/xunit.out
 status=${PIPESTATUS[0]}
 total=$(grep -oE 'Total: +[0-9]+' /tmp/xunit.out | awk '{s+=$2} END {print s+0}')
 failed=$(grep -oE '(Errors|Failed): +[0-9]+' /tmp/xunit.out | awk '{s+=$2} END {print s+0}')
