@@ -170,7 +170,7 @@ namespace DesktopTests
             var cacheRoot = Path.Combine(Path.GetTempPath(), caption, "eo.webbrowser.cache.20.0.81.0");
             Directory.CreateDirectory(Path.Combine(cacheRoot, "2020.1.1"));
             new ProxySettingsManager(Preferences(), AESEncryptionProviderFactory.GetAESEncryptionProvider())
-                .SaveProxySettings(new ProxySettingsModel(new Uri("http://proxy.local:3128")) { UseProxyServer = false });
+                .SaveProxySettings(new ProxySettingsModel(new Uri("http://localhost:3128"), "anna", "pw") { UseProxyServer = true, AuthenticationRequired = true });
 
             using (var form = OpenMainForm())
             {
@@ -182,8 +182,11 @@ namespace DesktopTests
                 Assert.Equal(Path.Combine(cacheRoot, "2026.12.1"), EO.WebBrowser.Runtime.DefaultEngineOptions.CachePath);
                 Assert.False(Directory.Exists(Path.Combine(cacheRoot, "2020.1.1")));
                 Assert.Equal("YOUR_EO_LICENSE_KEY", EO.WebBrowser.Runtime.LicenseKey);
-                Assert.Null(EO.WebBrowser.Runtime.DefaultEngineOptions.Proxy);
+                var proxy = EO.WebBrowser.Runtime.DefaultEngineOptions.Proxy;
+                Assert.Equal(new object[] { "localhost", 3128, "anna", "pw" }, new object[] { proxy.HostName, proxy.Port, proxy.UserName, proxy.Password });
             }
+            new ProxySettingsManager(Preferences(), AESEncryptionProviderFactory.GetAESEncryptionProvider()).SaveProxySettings(new ProxySettingsModel(new Uri("http://localhost:3128")) { UseProxyServer = false });
+            EO.WebBrowser.Runtime.DefaultEngineOptions.Proxy = null;
         }
 
         [Fact]
