@@ -1,0 +1,224 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Text
+Imports System.Windows.Forms
+Imports DesktopTests
+Imports EO.WebBrowser
+Imports NewCatalogue.Desktop.CatalogueModule
+Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Encryption
+Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InterfaceSettings
+Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InterfaceSettings.Models
+Imports TelleVio.Desktop.Com
+
+''' <summary>
+''' The COM component's jobs, called as the workshop program calls it; the page is played through
+''' the browser stand-in, whose script calls are written to standard output.
+''' </summary>
+Public Class ComComponentTests
+    Private Shared ReadOnly Server As CatalogueServer = CatalogueServer.Instance
+    Private ReadOnly Events As New List(Of String)
+    Private WithEvents Catalogue As New TelleVioCatalogueCOMInterface()
+
+    Private Sub OnStatus(status As Short) Handles Catalogue.MsgStatus
+        Events.Add("MsgStatus " & status)
+    End Sub
+
+    Private Sub OnString(ByRef lComm As Integer, ByRef sArg As String) Handles Catalogue.MsgString
+        Events.Add("MsgString " & lComm & " " & sArg)
+    End Sub
+
+    Private Sub OnCart(content As String) Handles Catalogue.CartContent
+        Events.Add("CartContent " & content)
+    End Sub
+
+    Private Sub OnStarted() Handles Catalogue.ApplicationStarted
+        Events.Add("ApplicationStarted")
+    End Sub
+
+    Private Sub OnClosed() Handles Catalogue.ApplicationClosed
+        Events.Add("ApplicationClosed")
+    End Sub
+
+    Private Shared Function Field(owner As Object, name As String) As Object
+        Return owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    Private Function MainForm() As COMMainForm
+        Return CType(Field(Field(Catalogue, "_newCatManager"), "_mainForm"), COMMainForm)
+    End Function
+
+    Private Function Page() As WebView
+        Return DesktopProgramTests.ViewOf(MainForm())
+    End Function
+
+    ''' <summary>What the page received from the desktop while the action ran.</summary>
+    Private Shared Function PageCalls(action As Action) As String
+        Dim output As New StringWriter()
+        Dim console = System.Console.Out
+        System.Console.SetOut(output)
+        Try
+            action()
+        Finally
+            System.Console.SetOut(console)
+        End Try
+        Return String.Join(vbLf, output.ToString().Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).Where(Function(x) x.StartsWith("window.postMessage")))
+    End Function
+
+    Private Sub Post(route As String, Optional json As String = Nothing)
+        Page().SendRequest(CatalogueServer.Address & "dms-api/" & route, "POST", If(json Is Nothing, Nothing, Encoding.UTF8.GetBytes(json)))
+    End Sub
+
+    Private Sub CartOperationFinished()
+        Post("SynchronousActionFinished", "{""synchronizationKey"":""CartRelatedOperation""}")
+    End Sub
+
+    Private Sub StartAndBeReady()
+        Catalogue.StartApplication()
+        Post("StoreInstantiated")
+        Events.Clear()
+    End Sub
+
+    <Fact>
+    Public Sub StartAndCloseRaiseTheirEventsAndStatuses()
+        Catalogue.StartApplication()
+        Assert.True(MainForm().Visible)
+        Assert.Empty(Events)
+        Post("StoreInstantiated")
+        Assert.Equal({"ApplicationStarted", "MsgStatus 101"}, Events)
+
+        Catalogue.CloseApplication()
+        Assert.False(MainForm().Visible)
+        Catalogue.StartApplication()
+        MainForm().Close()
+        Assert.False(MainForm().IsDisposed)
+        Catalogue.StartApplication()
+        Catalogue.StopKatalog()
+        Assert.Equal({"ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "ApplicationClosed", "MsgStatus 100",
+                      "ApplicationClosed", "MsgStatus 100", "MsgStatus 102"}, Events)
+    End Sub
+
+    <Fact>
+    Public Sub VehicleIdentificationReachesThePage()
+        StartAndBeReady()
+        Dim calls As New List(Of String)
+        calls.Add(PageCalls(Sub() Catalogue.SendCommand(4, 1234)))
+        calls.Add(PageCalls(Sub()
+                                CartOperationFinished()
+                                Catalogue.SendString(5, "ab12x")
+                            End Sub))
+        calls.Add(PageCalls(Sub()
+                                CartOperationFinished()
+                                Catalogue.SetNtypNr(42)
+                            End Sub))
+        calls.Add(PageCalls(Sub()
+                                CartOperationFinished()
+                                Catalogue.SendCommand(2, 7)
+                            End Sub))
+        calls.Add(PageCalls(Sub()
+                                CartOperationFinished()
+                                Catalogue.SetNatcode(55)
+                            End Sub))
+        calls.Add(PageCalls(Sub()
+                                CartOperationFinished()
+                                Catalogue.SendString(3, "0603-123")
+                            End Sub))
+        Assert.Equal({"window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""001234"",""messageSource"":""DmsCom""}, *)",
+                      "window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""AB12X"",""messageSource"":""DmsCom""}, *)",
+                      "window.postMessage({""messageType"":""setType"",""messageData"":{""typeId"":1000000042,""isPassengerVehicle"":false},""messageSource"":""DmsCom""}, *)",
+                      "window.postMessage({""messageType"":""setType"",""messageData"":{""typeId"":7,""isPassengerVehicle"":true},""messageSource"":""DmsCom""}, *)",
+                      "window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""55"",""messageSource"":""DmsCom""}, *)",
+                      "window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""0603-123"",""messageSource"":""DmsCom""}, *)"}, calls)
+        Assert.Equal({"MsgStatus 103", "MsgStatus 103", "MsgStatus 103", "MsgStatus 103"}, Events)
+    End Sub
+
+    <Fact>
+    Public Sub CallsWaitForThePageAndCartOperationsForEachOther()
+        Dim early = PageCalls(Sub()
+                                  Catalogue.SetKBA("0603-123")
+                                  Catalogue.SetButtonVisibility(False)
+                                  Catalogue.StartKatalogKTypNr("4711")
+                              End Sub)
+        Assert.Equal("", early)
+        Dim ready = PageCalls(Sub() Post("StoreInstantiated")).Split(CChar(vbLf))
+        Assert.Equal(3, ready.Length)
+        Assert.Contains("setComInitialRoute", ready(0))
+        Assert.Contains("""setTakeOverButtonVisibility"",""messageData"":false", ready(1))
+        Assert.Contains("""setCountrySpecificNumber"",""messageData"":""0603-123""", ready(2))
+        Assert.Contains("""typeId"":4711,""isPassengerVehicle"":true", PageCalls(AddressOf CartOperationFinished))
+        Assert.Equal("", PageCalls(AddressOf CartOperationFinished))
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceDataCreatesOrActivatesTheCart()
+        StartAndBeReady()
+        Dim xml = "<COMParameters xmlns=""www.rennodor.de""><Kunde>Jane</Kunde><KTypNr>4711</KTypNr></COMParameters>"
+        Assert.Contains("""messageType"":""createCart""", PageCalls(Sub() Catalogue.SetInterfaceData(xml)))
+        Dim data = PageCalls(AddressOf CartOperationFinished)
+        Assert.Contains("""messageType"":""setInterfaceData""", data)
+        Assert.Contains("""customerDisplayName"":""Jane""", data)
+        Assert.Contains("""vehicleTypeId"":4711,""vehicleTypeSpecified"":true", data)
+
+        CartOperationFinished()
+        Dim extended = PageCalls(Sub() Catalogue.SetInterfaceData(xml.Replace("</COMParameters>", "<ExtendedParameters><ExternalCartId>dms-77</ExternalCartId></ExtendedParameters></COMParameters>")))
+        Assert.Contains("""messageType"":""createOrActivateCart"",""messageData"":{""externalCartId"":""dms-77"",""interfaceData"":{", extended)
+        Assert.DoesNotContain("createCart", extended)
+    End Sub
+
+    <Fact>
+    Public Sub TakeOverButtonTextAndVisibility()
+        StartAndBeReady()
+        Dim calls = PageCalls(Sub()
+                                  Catalogue.SendCommand(0, 0)
+                                  Catalogue.SendCommand(1, 0)
+                                  Catalogue.SendString(1, "Übernehmen")
+                                  Catalogue.SetButtonText("Take over")
+                                  Catalogue.SetButtonVisibility(False)
+                              End Sub).Split(CChar(vbLf))
+        Assert.Equal({"false", "true", """Übernehmen""", """Take over""", "false"}, calls.Select(Function(x) x.Split({"""messageData"":"}, StringSplitOptions.None)(1).Split(","c)(0)))
+        Assert.Empty(Events)
+    End Sub
+
+    <Fact>
+    Public Sub WorkshopValuesComeFromThePagesSettings()
+        StartAndBeReady()
+        Assert.Equal(0, Catalogue.LabourValuesPerHour())
+        Assert.Empty(XDocument.Parse(Catalogue.KindOfWork()).Root.Elements())
+
+        Page().SendRequest(CatalogueServer.Address & "api/WorkshopSettings.json", "GET", Nothing)
+        Assert.Equal(1200, Catalogue.LabourValuesPerHour())
+        Assert.Equal(1200, Catalogue.UnitAWCnt())
+        Assert.Equal(1900, Catalogue.TaxValue())
+        Assert.Equal(1900, Catalogue.Mwst())
+        Dim labours = XDocument.Parse(Catalogue.KindOfWork()).Root.Elements("LABOUR").Select(Function(x) x.Element("PRICE_INDEX").Value & " " & x.Element("PRICES").Element("VK").Value & " " & x.Element("PRICES").Element("CURRENCY").Value)
+        Assert.Equal({"E 9550 EUR", "M 8500 EUR", "C 9000 EUR", " 9900 EUR"}, labours)
+        Assert.Equal(Catalogue.KindOfWork(), Catalogue.AWIdx())
+    End Sub
+
+    <Fact>
+    Public Sub TheCartComesBackAsCartContentAndMessage105()
+        Dim settings As New InterfaceSettingsManager(DesktopProgramTests.Preferences(), AESEncryptionProviderFactory.GetAESEncryptionProvider())
+        settings.SaveInterfaceSettings(New InterfaceSettingsModel With {
+            .ComSettings = New ComSettings With {.TransferZeroValues = False, .AddNumbersToWorkDescriptionsForCartTransfer = True},
+            .VKAT500Settings = New VKAT500Settings With {.VCAT500Directory = Path.GetTempPath()}})
+        StartAndBeReady()
+        Post("TransferCart", "{""articlePositions"":[{""articleNumber"":""0 986"",""designation"":""Pads"",""quantity"":{""amount"":2,""unit"":""St""},""salesPrice"":{""amount"":45.5,""currency"":""EUR""},""purchasePrice"":{""amount"":30},""discount"":0,""taxRate"":0.19}]," &
+                             """workPositions"":[{""workNumber"":""11"",""designation"":""Replace"",""quantity"":{""amount"":3,""unit"":""WorkUnit""},""hourlyQuantity"":{""amount"":0.25},""hourlySalesPrice"":{""amount"":80,""currency"":""EUR""},""discount"":0,""taxRate"":0.19,""typeId"":1}," &
+                             "{""designation"":""Zero"",""quantity"":{""amount"":0,""unit"":""WorkUnit""},""discount"":0,""taxRate"":0.19,""typeId"":1}],""textPositions"":[]}")
+        Assert.Equal(2, Events.Count)
+        Dim cart = XDocument.Parse(Events(0).Substring("CartContent ".Length))
+        Assert.Equal("0986", cart.Root.Element("PRODUCT_TYP_E").Element("ARTNR").Value)
+        Assert.Equal("4550", cart.Root.Element("PRODUCT_TYP_E").Element("PRICES").Element("VK").Value)
+        Dim work = cart.Root.Elements("PRODUCT_TYP_A").Single()
+        Assert.Equal("11 Replace", work.Element("DESC").Element("LINE").Value)
+        Assert.Equal("25", work.Element("AMOUNT").Value)
+        Assert.Equal("MsgString 105 " & Events(0).Substring("CartContent ".Length), Events(1))
+    End Sub
+
+    <Fact>
+    Public Sub MessagesAreRelayed()
+        Catalogue.SendMsg(7)
+        Catalogue.SendStringToClient(1, "hello")
+        Catalogue.clsCentroMin_MsgClose("bye")
+        Assert.Equal({"MsgStatus 7", "MsgString 105 hello"}, Events)
+    End Sub
+End Class
