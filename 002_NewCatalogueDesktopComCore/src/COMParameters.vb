@@ -58,6 +58,7 @@ Partial Public Class COMParameters
 #End Region
 
 #Region "TecDoc"
+    Public Property MessageId As String
 #End Region
 
 
