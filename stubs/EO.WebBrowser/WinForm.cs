@@ -21,7 +21,7 @@ namespace EO.WinForm
             var actions = new FlowLayoutPanel { Dock = DockStyle.Bottom, Height = 64 };
             actions.Controls.AddRange(new Control[] { _url, _method, _postData,
                 Action("Navigate", () => _webView.LoadUrl(_url.Text)),
-                Action("Send request", () => Show(_webView.SendRequest(_url.Text, _method.Text, _method.Text == "GET" ? null : Encoding.UTF8.GetBytes(_postData.Text)).ReadBody())),
+                Action("Send request", () => ShowPage(_webView.SendRequest(_url.Text, _method.Text, _method.Text == "GET" ? null : Encoding.UTF8.GetBytes(_postData.Text)).ReadBody())),
                 Action("Open window", () => _webView.OpenNewWindow(_url.Text)) });
             Controls.Add(_page);
             Controls.Add(actions);
@@ -33,8 +33,8 @@ namespace EO.WinForm
             set
             {
                 _webView = value;
-                _webView.LoadCompleted += (sender, e) => { _url.Text = e.Url; Show(_webView.PageText); };
-                Show(_webView.PageText);
+                _webView.LoadCompleted += (sender, e) => { _url.Text = e.Url; ShowPage(_webView.PageText); };
+                ShowPage(_webView.PageText);
             }
         }
 
@@ -45,7 +45,7 @@ namespace EO.WinForm
             return button;
         }
 
-        private void Show(string text)
+        private void ShowPage(string text)
         {
             _page.Text = (text ?? "").Replace("\r\n", "\n").Replace("\n", Environment.NewLine);
         }

@@ -72,6 +72,14 @@ Public Class ComComponentTests
         Post("SynchronousActionFinished", "{""synchronizationKey"":""CartRelatedOperation""}")
     End Sub
 
+    ''' <summary>What the page received for a call made once the previous cart operation finished.</summary>
+    Private Function AfterCartOperation(action As Action) As String
+        Return PageCalls(Sub()
+                             CartOperationFinished()
+                             action()
+                         End Sub)
+    End Function
+
     Private Sub StartAndBeReady()
         Catalogue.StartApplication()
         Post("StoreInstantiated")
@@ -102,26 +110,11 @@ Public Class ComComponentTests
         StartAndBeReady()
         Dim calls As New List(Of String)
         calls.Add(PageCalls(Sub() Catalogue.SendCommand(4, 1234)))
-        calls.Add(PageCalls(Sub()
-                                CartOperationFinished()
-                                Catalogue.SendString(5, "ab12x")
-                            End Sub))
-        calls.Add(PageCalls(Sub()
-                                CartOperationFinished()
-                                Catalogue.SetNtypNr(42)
-                            End Sub))
-        calls.Add(PageCalls(Sub()
-                                CartOperationFinished()
-                                Catalogue.SendCommand(2, 7)
-                            End Sub))
-        calls.Add(PageCalls(Sub()
-                                CartOperationFinished()
-                                Catalogue.SetNatcode(55)
-                            End Sub))
-        calls.Add(PageCalls(Sub()
-                                CartOperationFinished()
-                                Catalogue.SendString(3, "0603-123")
-                            End Sub))
+        calls.Add(AfterCartOperation(Sub() Catalogue.SendString(5, "ab12x")))
+        calls.Add(AfterCartOperation(Sub() Catalogue.SetNtypNr(42)))
+        calls.Add(AfterCartOperation(Sub() Catalogue.SendCommand(2, 7)))
+        calls.Add(AfterCartOperation(Sub() Catalogue.SetNatcode(55)))
+        calls.Add(AfterCartOperation(Sub() Catalogue.SendString(3, "0603-123")))
         Assert.Equal({"window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""001234"",""messageSource"":""DmsCom""}, *)",
                       "window.postMessage({""messageType"":""setCountrySpecificNumber"",""messageData"":""AB12X"",""messageSource"":""DmsCom""}, *)",
                       "window.postMessage({""messageType"":""setType"",""messageData"":{""typeId"":1000000042,""isPassengerVehicle"":false},""messageSource"":""DmsCom""}, *)",
