@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Threading;
 using Microsoft.Win32;
 using Xunit;
@@ -47,6 +48,21 @@ namespace DesktopTests
             }
         }
 
+        [DllImport("libc")] private static extern int symlink(string target, string link);
+        [DllImport("libc")] private static extern int chmod(string path, int mode);
+
+        // The tool quotes the self-registering executables' paths; Mono starts such a name only as a
+        // path relative to the current folder, through a link named " to / and a link beside the
+        // executable whose name ends in the quote (with a Windows path, also under the name with its
+        // backslash), and only when the file may be executed.
+        private void SelfRegisteringServer(string folder, string name)
+        {
+            var exe = Copy(Built("stubs/WindowsTools/SelfRegisteringServer", "SelfRegisteringServer.exe"), Path.Combine(folder, name.Replace('\\', '/')));
+            chmod(exe, Convert.ToInt32("755", 8));
+            symlink(Path.GetFileName(exe), exe + "\"");
+            if (name.Contains("\\")) symlink(name.Replace('\\', '/'), Path.Combine(_dir, folder, name) + "\"");
+        }
+
         private string[] Calls(string folder)
         {
             var log = Path.Combine(_dir, folder, "calls.log");
@@ -57,10 +73,9 @@ namespace DesktopTests
         {
             var exe = Copy(Built("005_TelleVioDesktopSetupInstrumentat/src", "TelleVio.Desktop.Setup.Instrumentation.exe"), "setup/TelleVio.Desktop.Setup.Instrumentation.exe");
             Copy(Built("stubs/WindowsTools/RegAsm", "RegAsm.exe"), "Framework/v4.0.30319/RegAsm.exe");
-            foreach (var name in new[] { "NCCom1Wrapper.exe", "NCCom2Wrapper.exe" })
-            {
-                Copy(Built("stubs/WindowsTools/SelfRegisteringServer", "SelfRegisteringServer.exe"), "setup/" + name);
-            }
+            SelfRegisteringServer("setup", "NCCom1Wrapper.exe");
+            SelfRegisteringServer("setup", "NCCom2Wrapper.exe");
+            symlink("/", Path.Combine(_dir, "\""));
             File.WriteAllText(Path.Combine(_dir, "setup/TalnoVia.online Desktop Edition Com.dll"), "");
             using (var key = Registry.LocalMachine.CreateSubKey(FrameworkKey))
             {
@@ -73,6 +88,7 @@ namespace DesktopTests
         {
             Registry.LocalMachine.DeleteSubKeyTree(FrameworkKey, false);
             Registry.LocalMachine.DeleteSubKeyTree(SmartClientKey, false);
+            File.Delete(Path.Combine(_dir, "\""));
             Directory.Delete(_dir, true);
         }
 
@@ -103,17 +119,21 @@ namespace DesktopTests
         }
 
         [Fact]
-        public void InstallUnregistersTheOldPartsFirst()
+        public void InstallUnregistersTheOldPartsThenRegisters()
         {
             var exe = InstallInstrumentation();
             var result = Run(exe, "", _dir);
 
-            Assert.StartsWith("installation", File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt")));
+            Assert.Equal(0, result.exitCode);
+            var log = File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt"));
+            Assert.StartsWith("installation", log);
+            Assert.Contains("/register /codebase", log);
             // no classic install: the first RegAsm call unregisters the NewCatalogue part
-            Assert.Equal(new[] { "failed /unregister " + Path.Combine(_dir, "setup/NewCatalogue.Desktop.Com.dll") }, Calls("Framework/v4.0.30319"));
-            // the quoted path of the first wrapper is where Mono stops the run
-            Assert.NotEqual(0, result.exitCode);
-            Assert.Contains("Cannot find the specified file", result.output);
+            var dll = Path.Combine(_dir, "setup/TalnoVia.online Desktop Edition Com.dll");
+            Assert.Equal(new[] { "failed /unregister " + Path.Combine(_dir, "setup/NewCatalogue.Desktop.Com.dll"), "/unregister " + dll, "/register /codebase " + dll },
+                         Calls("Framework/v4.0.30319"));
+            Assert.Equal(new[] { "NCCom1Wrapper.exe unregistered", "NCCom2Wrapper.exe unregistered", "NCCom1Wrapper.exe unregistered", "NCCom2Wrapper.exe unregistered",
+                                 "NCCom1Wrapper.exe registered", "NCCom2Wrapper.exe registered" }, Calls("setup"));
         }
 
         [Fact]
@@ -121,30 +141,36 @@ namespace DesktopTests
         {
             var exe = InstallInstrumentation();
             var classic = Path.Combine(_dir, "classic");
-            File.WriteAllText(Copy(exe, "classic/Programm/prjKatalogAXNET.dll"), "");
+            SelfRegisteringServer("classic", "Programm\\prjkatalogax.exe");
+            SelfRegisteringServer("classic", "Programm\\CEDComWrapper.exe");
+            File.WriteAllText(Path.Combine(classic, "Programm/prjKatalogAXNET.dll"), "");
             using (var key = Registry.LocalMachine.CreateSubKey(SmartClientKey))
             {
                 key.SetValue("PathProg", classic);
             }
             Run(exe, "", _dir);
-            Assert.StartsWith("failed /unregister " + Path.Combine(_dir, "setup"), Calls("Framework/v4.0.30319").Single());
+            Assert.StartsWith("failed /unregister " + Path.Combine(_dir, "setup"), Calls("Framework/v4.0.30319").First());
+            Assert.Empty(Calls("classic/Programm"));
 
             File.Delete(Path.Combine(_dir, "Framework/v4.0.30319/calls.log"));
             File.WriteAllText(Path.Combine(classic, "Programm/Net.exe"), "");
-            Run(exe, "", _dir);
-            Assert.Equal(new[] { "/unregister " + Path.Combine(classic, "Programm\\prjKatalogAXNET.dll") }, Calls("Framework/v4.0.30319"));
+            Assert.Equal(0, Run(exe, "", _dir).exitCode);
+            Assert.Equal("/unregister " + Path.Combine(classic, "Programm\\prjKatalogAXNET.dll"), Calls("Framework/v4.0.30319").First());
+            Assert.Equal(new[] { "prjkatalogax.exe unregistered", "CEDComWrapper.exe unregistered" }, Calls("classic/Programm"));
         }
 
         [Fact]
         public void UninstallOnlyForExactlyU()
         {
             var exe = InstallInstrumentation();
-            Run(exe, "u", _dir);
-            Assert.Equal("uninstallation", File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt")));
+            Assert.Equal(0, Run(exe, "u", _dir).exitCode);
+            Assert.StartsWith("uninstallation", File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt")));
             Assert.Equal(new[] { "/unregister " + Path.Combine(_dir, "setup/TalnoVia.online Desktop Edition Com.dll") }, Calls("Framework/v4.0.30319"));
+            Assert.Equal(new[] { "NCCom1Wrapper.exe unregistered", "NCCom2Wrapper.exe unregistered" }, Calls("setup"));
 
             Run(exe, "U", _dir);
-            Assert.Equal("uninstallationinstallation", File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt")));
+            Assert.StartsWith("/register /codebase", Calls("Framework/v4.0.30319").Last());
+            Assert.Contains("-" + Environment.NewLine + "installation", File.ReadAllText(Path.Combine(_dir, "setup/logfile.txt")));
         }
 
         [Fact]

@@ -23,7 +23,7 @@ internal static class Program
         return 0;
     }
 
-    // The folder of this file; started through a Windows path ("...\\RegAsm.exe"), the backslashes
+    // The folder of this file; started through a Windows path ("...\\MsiExec.exe"), the backslashes
     // are separators too.
     private static string Beside() =>
         Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location.Replace('\\', '/'));

@@ -22,8 +22,8 @@ internal static class Program
         return 0;
     }
 
-    // The folder of this file; started through a Windows path ("...\\RegAsm.exe"), the backslashes
-    // are separators too.
+    // The folder of this file; started through a Windows path ("...\\Programm\\prjkatalogax.exe"),
+    // the backslashes are separators too.
     private static string Beside() =>
         Path.GetDirectoryName(Assembly.GetEntryAssembly().Location.Replace('\\', '/'));
 }
