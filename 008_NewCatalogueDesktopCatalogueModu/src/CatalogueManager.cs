@@ -36,6 +36,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
         private readonly IUserPreferencesProvider _userPreferencesProvider;
         private COMMainForm _mainForm;
         private WorkshopSettings _workshopSettings;
+        private bool _pageReady;
 
         public event EventHandler ApplicationStarted;
         public event EventHandler ApplicationClosed;
@@ -133,6 +134,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
 
         /// <summary>
         /// The first start checks the version (as COM) and loads the catalogue; every start shows it.
+        /// The loaded page reports itself ready only once, so a later start is announced here.
         /// </summary>
         public void StartApplication()
         {
@@ -153,7 +155,12 @@ namespace NewCatalogue.Desktop.CatalogueModule
                 }
                 _mainForm = CreateMainForm();
             }
+            var pageReady = _pageReady;
             _mainForm.Show();
+            if (pageReady)
+            {
+                ApplicationStarted?.Invoke(this, EventArgs.Empty);
+            }
         }
 
         public void CloseApplication()
@@ -224,6 +231,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
         {
             _javaScriptBridge.SetComInitialRoute();
             _javaScriptBridge.OnApplicationStarted();
+            _pageReady = true;
             ApplicationStarted?.Invoke(this, EventArgs.Empty);
         }
 

@@ -101,8 +101,9 @@ Public Class ComComponentTests
         Assert.False(MainForm().IsDisposed)
         Catalogue.StartApplication()
         Catalogue.StopKatalog()
-        Assert.Equal({"ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "ApplicationClosed", "MsgStatus 100",
-                      "ApplicationClosed", "MsgStatus 100", "MsgStatus 102"}, Events)
+        ' the page, still loaded, does not report itself ready again: each later start is announced
+        Assert.Equal({"ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "ApplicationStarted", "MsgStatus 101",
+                      "ApplicationClosed", "MsgStatus 100", "ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "MsgStatus 102"}, Events)
     End Sub
 
     <Fact>

@@ -85,6 +85,7 @@ namespace DesktopTests
             ""articlePositions"":[{""articleNumber"":""0 986 4ä"",""designation"":""Bremsbeläge"",""manufacturerName"":""BOSCH"",""supplierId"":""30"",
                 ""quantity"":{""amount"":2,""unit"":""St""},""salesPrice"":{""amount"":45.5,""currency"":""EUR""},""purchasePrice"":{""amount"":30,""currency"":""EUR""}}],
             ""workPositions"":[{""designation"":""Bremsbeläge ersetzen"",""quantity"":{""amount"":1.5,""unit"":""WorkUnit""}},
+                               {""designation"":""Scheiben prüfen"",""quantity"":{""amount"":1.2,""unit"":""WorkUnit""}},
                                {""designation"":""Nullposition"",""quantity"":{""amount"":0,""unit"":""WorkUnit""}}],
             ""textPositions"":[{""text"":""Hinweis""}]}";
 
@@ -199,11 +200,12 @@ namespace DesktopTests
             }
             var bytes = File.ReadAllBytes(Directory.GetFiles(folder).Single());
             var lines = Encoding.GetEncoding(1252).GetString(bytes).Split(new[] { Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
-            Assert.Equal(3, lines.Length);
+            Assert.Equal(4, lines.Length);
             Assert.Contains("Bremsbeläge", lines[0]);
             Assert.Equal("09864A", lines[0].Substring(10, 6).Trim());
-            Assert.Contains(" AW: Bremsbeläge ersetzen", lines[1]);
-            Assert.Contains("Hinweis", lines[2]);
+            Assert.Equal("015 AW: Bremsbeläge ersetzen", lines[1].Substring(20, 28));
+            Assert.Equal("012 AW: Scheiben prüfen", lines[2].Substring(20, 23));
+            Assert.Contains("Hinweis", lines[3]);
             Assert.DoesNotContain((byte)0xC3, bytes);
 
             folder = SaveInterfaceSettings(true, VKAT500Encding.UTF8);

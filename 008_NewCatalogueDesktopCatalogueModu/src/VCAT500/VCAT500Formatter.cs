@@ -63,7 +63,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.VCAT500
 
             AppendNumeric(builder, "", 6);
             AppendString(builder, "", 14);
-            AppendNumeric(builder, (ncWork.Quantity.Amount * 10).ToString(), 3);
+            AppendNumeric(builder, ((int)(ncWork.Quantity.Amount * 10)).ToString(), 3);
             AppendString(builder, " AW: ", 5);
 
             string descriptionLine1 = "";
