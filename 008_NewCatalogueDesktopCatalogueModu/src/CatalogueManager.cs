@@ -155,9 +155,8 @@ namespace NewCatalogue.Desktop.CatalogueModule
                 }
                 _mainForm = CreateMainForm();
             }
-            var pageReady = _pageReady;
             _mainForm.Show();
-            if (pageReady)
+            if (_pageReady)
             {
                 ApplicationStarted?.Invoke(this, EventArgs.Empty);
             }
