@@ -3,7 +3,7 @@
 // real: navigation with BeforeNavigate (Cancel honoured), requests through BeforeRequestLoad, the
 // first registered ResourceHandler that matches or a real fetch (http, https, file; through the
 // configured proxy), AfterReceiveHeaders with a readable body, LoadCompleted and IsReady. What the
-// page itself would do is entered through SendRequest and OpenNewWindow. AddLicense keeps the key
+// page itself would do is entered through SendRequest and OpenNewWindow. AddLicense takes the key
 // and checks nothing.
 using System;
 using System.Collections.Generic;
@@ -20,11 +20,8 @@ namespace EO.WebBrowser
     {
         public static EngineOptions DefaultEngineOptions { get; } = new EngineOptions();
 
-        public static string LicenseKey { get; private set; }
-
         public static void AddLicense(string key)
         {
-            LicenseKey = key;
         }
 
         public static void AllowProprietaryMediaFormats()

@@ -1,15 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Text
-Imports System.Windows.Forms
-Imports DesktopTests
-Imports EO.WebBrowser
-Imports NewCatalogue.Desktop.CatalogueModule
-Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Encryption
-Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InterfaceSettings
-Imports NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InterfaceSettings.Models
-Imports TelleVio.Desktop.Com
-
 ''' <summary>
 ''' The COM component's jobs, called as the workshop program calls it; the page is played through
 ''' the browser stand-in, whose script calls are written to standard output.
@@ -145,12 +133,15 @@ Public Class ComComponentTests
     <Fact>
     Public Sub InterfaceDataCreatesOrActivatesTheCart()
         StartAndBeReady()
-        Dim xml = "<COMParameters xmlns=""www.rennodor.de""><Kunde>Jane</Kunde><KTypNr>4711</KTypNr></COMParameters>"
+        Dim xml = "<COMParameters xmlns=""www.rennodor.de""><Kunde>Jane</Kunde><KBA>0603-123</KBA><KTypNr>4711</KTypNr><Natcode>123</Natcode><KW>85</KW></COMParameters>"
         Assert.Contains("""messageType"":""createCart""", PageCalls(Sub() Catalogue.SetInterfaceData(xml)))
         Dim data = PageCalls(AddressOf CartOperationFinished)
         Assert.Contains("""messageType"":""setInterfaceData""", data)
         Assert.Contains("""customerDisplayName"":""Jane""", data)
-        Assert.Contains("""vehicleTypeId"":4711,""vehicleTypeSpecified"":true", data)
+        Assert.Contains("""vehicleTypeId"":4711,""vehicleTypeSpecified"":true,""vehicleATNatcode"":""123"",""vehicleATNatcodeSpecified"":true", data)
+        Assert.Contains("""vehicleKBANr"":""0603-123"",""vehicleKW"":85,""vehicleKWSpecified"":true", data)
+        ' the horsepower was not sent: its Specified flag leaves it out
+        Assert.DoesNotContain("""vehicleHP"":", data)
 
         CartOperationFinished()
         Dim extended = PageCalls(Sub() Catalogue.SetInterfaceData(xml.Replace("</COMParameters>", "<ExtendedParameters><ExternalCartId>dms-77</ExternalCartId></ExtendedParameters></COMParameters>")))
@@ -176,7 +167,9 @@ Public Class ComComponentTests
     Public Sub WorkshopValuesComeFromThePagesSettings()
         StartAndBeReady()
         Assert.Equal(0, Catalogue.LabourValuesPerHour())
-        Assert.Empty(XDocument.Parse(Catalogue.KindOfWork()).Root.Elements())
+        Dim empty = XDocument.Parse(Catalogue.KindOfWork()).Root
+        Assert.Equal("EXPORT", empty.Name.LocalName)
+        Assert.Empty(empty.Elements())
 
         Page().SendRequest(CatalogueServer.Address & "api/WorkshopSettings.json", "GET", Nothing)
         Assert.Equal(1200, Catalogue.LabourValuesPerHour())
@@ -195,16 +188,21 @@ Public Class ComComponentTests
             .ComSettings = New ComSettings With {.TransferZeroValues = False, .AddNumbersToWorkDescriptionsForCartTransfer = True},
             .VKAT500Settings = New VKAT500Settings With {.VCAT500Directory = Path.GetTempPath()}})
         StartAndBeReady()
-        Post("TransferCart", "{""articlePositions"":[{""articleNumber"":""0 986"",""designation"":""Pads"",""quantity"":{""amount"":2,""unit"":""St""},""salesPrice"":{""amount"":45.5,""currency"":""EUR""},""purchasePrice"":{""amount"":30},""discount"":0,""taxRate"":0.19}]," &
-                             """workPositions"":[{""workNumber"":""11"",""designation"":""Replace"",""quantity"":{""amount"":3,""unit"":""WorkUnit""},""hourlyQuantity"":{""amount"":0.25},""hourlySalesPrice"":{""amount"":80,""currency"":""EUR""},""discount"":0,""taxRate"":0.19,""typeId"":1}," &
-                             "{""designation"":""Zero"",""quantity"":{""amount"":0,""unit"":""WorkUnit""},""discount"":0,""taxRate"":0.19,""typeId"":1}],""textPositions"":[]}")
+        Post("TransferCart", "{""showInclusiveTexts"":true,""articlePositions"":[{""articleNumber"":""ab-12.3ä"",""designation"":""Pad <set>"",""quantity"":{""amount"":2.5,""unit"":""St""},""salesPrice"":{""amount"":45.5,""currency"":""EUR""},""purchasePrice"":{""amount"":7},""discount"":0,""taxRate"":0.19,""isRemanufacturedPart"":true}]," &
+                             """workPositions"":[{""workNumber"":""11"",""designation"":""Replace"",""quantity"":{""amount"":3,""unit"":""WorkUnit""},""hourlyQuantity"":{""amount"":0.25},""hourlySalesPrice"":{""amount"":80,""currency"":""EUR""},""discount"":0,""taxRate"":0.19,""typeId"":1,""workType"":""Mechanics""," &
+                             """inclusiveWorks"":[{""name"":""Check"",""workNumber"":""12"",""originalQuantity"":{""amount"":2,""unit"":""WorkUnit""}}]}," &
+                             "{""designation"":""Zero"",""quantity"":{""amount"":0,""unit"":""WorkUnit""},""discount"":0,""taxRate"":0.19,""typeId"":1}],""textPositions"":[{""text"":""Note""}]}")
         Assert.Equal(2, Events.Count)
         Dim cart = XDocument.Parse(Events(0).Substring("CartContent ".Length))
-        Assert.Equal("0986", cart.Root.Element("PRODUCT_TYP_E").Element("ARTNR").Value)
-        Assert.Equal("4550", cart.Root.Element("PRODUCT_TYP_E").Element("PRICES").Element("VK").Value)
+        Dim article = cart.Root.Element("PRODUCT_TYP_E")
+        Assert.Equal({"AB123A", "250", "0", "4550", "700", "Pad &lt;set&gt;"},
+                     {article.Element("ARTNR").Value, article.Element("AMOUNT").Value, article.Element("VAT_KEY").Value,
+                      article.Element("PRICES").Element("VK").Value, article.Element("PRICES").Element("EK").Value, article.Element("DESC").Element("LINE").Value})
+        ' the zero-quantity work is dropped, the other goes out in hours with its inclusive work
         Dim work = cart.Root.Elements("PRODUCT_TYP_A").Single()
-        Assert.Equal("11 Replace", work.Element("DESC").Element("LINE").Value)
-        Assert.Equal("25", work.Element("AMOUNT").Value)
+        Assert.Equal({"11 Replace", "12 - Check - 2 WorkUnit"}, work.Element("DESC").Elements("LINE").Select(Function(x) x.Value))
+        Assert.Equal({"25", "8000", "M"}, {work.Element("AMOUNT").Value, work.Element("PRICES").Element("VK").Value, work.Element("PRICE_INDEX").Value})
+        Assert.Equal("Note", cart.Root.Element("PRODUCT_TYP_T").Element("DESC").Element("LINE").Value)
         Assert.Equal("MsgString 105 " & Events(0).Substring("CartContent ".Length), Events(1))
     End Sub
 

@@ -10,7 +10,8 @@ namespace DesktopTests
 {
     /// <summary>
     /// Serves stubs/CatalogueServer on localhost:8765, where the settings point; a test may answer a
-    /// path with other text, or with 404 (null).
+    /// path with other text, or with 404 (null). It answers any host name, so it also serves as a
+    /// proxy, whose requests are recorded in their proxy form (the whole address).
     /// </summary>
     public sealed class CatalogueServer
     {
@@ -24,7 +25,7 @@ namespace DesktopTests
         private CatalogueServer()
         {
             var listener = new HttpListener();
-            listener.Prefixes.Add(Address);
+            listener.Prefixes.Add(Address.Replace("localhost", "*"));
             listener.Start();
             new Thread(() =>
             {
@@ -32,7 +33,7 @@ namespace DesktopTests
                 {
                     var context = listener.GetContext();
                     var path = context.Request.Url.AbsolutePath.TrimStart('/');
-                    Requested.Enqueue(context.Request.HttpMethod + " " + path);
+                    Requested.Enqueue(context.Request.HttpMethod + " " + context.Request.RawUrl.TrimStart('/'));
                     string body;
                     if (!Overrides.TryGetValue(path, out body) && File.Exists(Path.Combine(_root, path)))
                     {

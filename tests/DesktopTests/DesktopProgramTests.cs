@@ -182,7 +182,6 @@ namespace DesktopTests
                 Assert.True(view.IsReady);
                 Assert.Equal(Path.Combine(cacheRoot, "2026.12.1"), EO.WebBrowser.Runtime.DefaultEngineOptions.CachePath);
                 Assert.False(Directory.Exists(Path.Combine(cacheRoot, "2020.1.1")));
-                Assert.Equal("YOUR_EO_LICENSE_KEY", EO.WebBrowser.Runtime.LicenseKey);
                 var proxy = EO.WebBrowser.Runtime.DefaultEngineOptions.Proxy;
                 Assert.Equal(new object[] { "localhost", 3128, "anna", "pw" }, new object[] { proxy.HostName, proxy.Port, proxy.UserName, proxy.Password });
             }

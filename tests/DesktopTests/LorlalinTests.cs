@@ -3,7 +3,6 @@ using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Data.Linq.Mapping;
 using System.Data.SqlClient;
-using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Xml.Linq;
@@ -44,7 +43,6 @@ namespace DesktopTests
             Assert.Equal(-1, SafeConvert.ToInt32(null, -1));
             Assert.Equal(42, "42".SafeToInt32());
             Assert.Equal(12, "12".ToInt32());
-            var separator = NumberFormatInfo.CurrentInfo.NumberDecimalSeparator;
             Assert.Equal(2.5m, SafeConvert.ToDecimal("2#5", 0m, "#"));
             Assert.Equal("2#5", SafeConvert.ToString(2.5m, "", "#"));
             Assert.Equal("x", SafeConvert.ToString(null, "x"));
@@ -53,7 +51,6 @@ namespace DesktopTests
             Assert.Equal("bad", SafeConvert.FromBase64("%%%", "bad"));
             Assert.Equal("0x0201", SafeConvert.ToHexadecimal(new byte[] { 1, 2 }));
             Assert.Equal("0201", SafeConvert.ToHexadecimal(new byte[] { 1, 2 }, false));
-            Assert.NotNull(separator);
         }
 
         [Fact]

@@ -59,36 +59,41 @@ namespace DesktopTests
         [Fact]
         public void ProxySettingsAreShownTestedAndSaved()
         {
+            // the catalogue's host has no DNS entry: only the proxy, played by the test server, reaches it
+            var startupUrl = Settings.Default.StartupUrl;
+            Settings.Default["StartupUrl"] = "http://catalogue.test:8765/login.html";
             Proxies().SaveProxySettings(new ProxySettingsModel(new Uri("http://localhost:1"), "anna", "pw") { UseProxyServer = true, AuthenticationRequired = false });
-            using (var form = Open())
+            try
             {
-                Assert.Equal(Settings.Default.ApplicationCaption, form.Text);
-                Assert.True(Find<CheckBox>(form, "UseProxyServerCheckbox").Checked);
-                Assert.Equal("http://localhost:1/", Find<TextBox>(form, "ProxyServerAddressTextbox").Text);
-                Assert.True(Find<Panel>(form, "ProxyServerAddressPanel").Enabled);
-                Assert.False(Find<Control>(form, "UserNameLayoutPanel").Enabled);
-                Find<CheckBox>(form, "AuthenticationRequiredCheckbox").Checked = true;
-                Assert.True(Find<Control>(form, "UserNameLayoutPanel").Enabled);
-
-                // the catalogue does not answer: the test fails, and OK does not save
-                Server.Overrides["login.html"] = null;
-                try
+                using (var form = Open())
                 {
+                    Assert.Equal(Settings.Default.ApplicationCaption, form.Text);
+                    Assert.True(Find<CheckBox>(form, "UseProxyServerCheckbox").Checked);
+                    Assert.Equal("http://localhost:1/", Find<TextBox>(form, "ProxyServerAddressTextbox").Text);
+                    Assert.True(Find<Panel>(form, "ProxyServerAddressPanel").Enabled);
+                    Assert.False(Find<Control>(form, "UserNameLayoutPanel").Enabled);
+                    Find<CheckBox>(form, "AuthenticationRequiredCheckbox").Checked = true;
+                    Assert.True(Find<Control>(form, "UserNameLayoutPanel").Enabled);
+
+                    // the proxy does not answer: the test fails, and OK does not save
                     Assert.Contains("test failed", TestSettings(form));
                     Assert.Contains("test failed", DesktopProgramTests.AnswerMessageBox(() => Find<Button>(form, "ProxySettingsOKButton").PerformClick()));
-                }
-                finally
-                {
-                    Server.Overrides.TryRemove("login.html", out _);
-                }
-                Assert.False(Proxies().GetProxySettings().AuthenticationRequired);
-                Assert.Contains("tested successfully", TestSettings(form));
+                    Assert.False(Proxies().GetProxySettings().AuthenticationRequired);
 
-                Find<CheckBox>(form, "UseProxyServerCheckbox").Checked = false;
-                Assert.False(Find<Panel>(form, "ProxyServerAddressPanel").Enabled);
-                Assert.False(Find<Control>(form, "UserNameLayoutPanel").Enabled);
-                Find<TextBox>(form, "ProxyServerAddressTextbox").Text = "http://localhost:1";
-                Assert.True(EndsApplication(() => Find<Button>(form, "ProxySettingsOKButton").PerformClick()));
+                    Find<TextBox>(form, "ProxyServerAddressTextbox").Text = CatalogueServer.Address;
+                    Assert.Contains("tested successfully", TestSettings(form));
+                    Assert.Contains("GET http://catalogue.test:8765/login.html", Server.Requested);
+
+                    Find<CheckBox>(form, "UseProxyServerCheckbox").Checked = false;
+                    Assert.False(Find<Panel>(form, "ProxyServerAddressPanel").Enabled);
+                    Assert.False(Find<Control>(form, "UserNameLayoutPanel").Enabled);
+                    Assert.Contains("test failed", TestSettings(form));
+                    Assert.True(EndsApplication(() => Find<Button>(form, "ProxySettingsOKButton").PerformClick()));
+                }
+            }
+            finally
+            {
+                Settings.Default["StartupUrl"] = startupUrl;
             }
             var saved = Proxies().GetProxySettings();
             Assert.False(saved.UseProxyServer);

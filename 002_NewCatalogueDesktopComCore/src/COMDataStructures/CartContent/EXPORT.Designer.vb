@@ -1,5 +1,3 @@
-Imports System.Xml.Serialization
-
 Namespace COMDataStructures.CartContent
     '''<remarks/>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "4.6.1055.0"),
