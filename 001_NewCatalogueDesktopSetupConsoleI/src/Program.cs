@@ -30,10 +30,12 @@ namespace NewCatalogue.Desktop.Setup.ConsoleInstaller
             // never stops the remaining ones.
             try
             {
-                // Process.Start does not wait for MsiExec to exit and ignores its result, so all
-                // five uninstalls may run at once and the shortcut check can run before the
-                // uninstall finishes.
-                Process.Start("MsiExec.exe", arguments);
+                // Windows Installer runs one installation at a time, so each uninstall is awaited
+                // before the shortcut check and the next product code; its result is ignored.
+                using (Process process = Process.Start("MsiExec.exe", arguments))
+                {
+                    process.WaitForExit();
+                }
                 UninstallInformationAndSupportShortcut();
             }
             catch (Exception)

@@ -273,7 +273,7 @@ Imports NewCatalogue.Desktop.Interfaces
         FunctionCallLogger("COM1 Function (UNDOCUMENTED): SendStringToClient", "lComm: " & lComm.ToString & "sArg: " & sArg)
         ' The event always carries code 105, whatever lComm holds. lComm is only logged.
         RaiseEvent MsgString(105, sArg)
-        FunctionCallLogger("COM1 Event: MsgString", "105, " & sArg.ToString)
+        FunctionCallLogger("COM1 Event: MsgString", "105, " & sArg)
     End Sub
 
     ''' <summary>

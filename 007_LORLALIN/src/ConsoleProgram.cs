@@ -44,9 +44,8 @@ namespace LORLALIN
         {
             // Set color to white and write the message
             Console.ForegroundColor = ConsoleColor.White;
-            // The message is run through string.Format again here, so braces that survive in an
-            // already formatted text, such as one passed on from SaySingle, are read as
-            // placeholders and can throw a FormatException.
+            // The single-line writers and the Exception overloads pass their finished text as an
+            // argument, so braces in it are printed as they are.
             Console.WriteLine(string.Format(format, arg0));
             // Resetting the color after every message keeps the next output, including input the
             // user types, from picking up this color.
@@ -59,7 +58,7 @@ namespace LORLALIN
         /// <param name="format">Message format.</param>
         /// <param name="arg0">Format parameters.</param>
         protected static void SaySingle(string format, params object[] arg0) =>
-            Say(GetSingleString(format, arg0));
+            Say("{0}", GetSingleString(format, arg0));
 
         /// <summary>
         /// To tell the current progress or current state.
@@ -82,7 +81,7 @@ namespace LORLALIN
         /// <param name="format">Message format.</param>
         /// <param name="arg0">Format parameters.</param>
         protected static void StateSingle(string format, params object[] arg0) =>
-            State(GetSingleString(format, arg0));
+            State("{0}", GetSingleString(format, arg0));
 
         /// <summary>
         /// To tell about something that's has been succeed.
@@ -93,8 +92,8 @@ namespace LORLALIN
         {
             // Set color to green and write the message
             Console.ForegroundColor = ConsoleColor.Green;
-            // Green marks success; like the other writers, the text is formatted again, so literal
-            // braces need doubling.
+            // Green marks success; like the other writers, literal braces in the format need
+            // doubling.
             Console.WriteLine(string.Format(format, arg0));
             Console.ResetColor();
         }
@@ -105,7 +104,7 @@ namespace LORLALIN
         /// <param name="format">Message format.</param>
         /// <param name="arg0">Format parameters.</param>
         protected static void SucceedSingle(string format, params object[] arg0) =>
-            Succeed(GetSingleString(format, arg0));
+            Succeed("{0}", GetSingleString(format, arg0));
 
         /// <summary>
         /// To warn about something.
@@ -128,7 +127,7 @@ namespace LORLALIN
         /// <param name="format">Message format.</param>
         /// <param name="arg0">Format parameters.</param>
         protected static void WarnSingle(string format, params object[] arg0) =>
-            Warn(GetSingleString(format, arg0));
+            Warn("{0}", GetSingleString(format, arg0));
 
         /// <summary>
         /// To tell about something that go wrong.
@@ -151,21 +150,21 @@ namespace LORLALIN
         /// <param name="format">Message format.</param>
         /// <param name="arg0">Format parameters.</param>
         protected static void FailSingle(string format, params object[] arg0) =>
-            Fail(GetSingleString(format, arg0));
+            Fail("{0}", GetSingleString(format, arg0));
 
         /// <summary>
         /// To tell about a fatal exception and then the program should be stopped after that.
         /// </summary>
         /// <param name="ex">The exception.</param>
         protected static void Fail(Exception ex) =>
-            Fail(ex.Message);
+            Fail("{0}", ex.Message);
 
         /// <summary>
         /// To tell about a fatal exception and then the program should be stopped after that in a single line, will be truncated if it's too long.
         /// </summary>
         /// <param name="ex">The exception.</param>
         protected static void FailSingle(Exception ex) =>
-            FailSingle(ex.Message);
+            FailSingle("{0}", ex.Message);
 
         /// <summary>
         /// To ask the user about something.

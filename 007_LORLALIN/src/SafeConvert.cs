@@ -280,15 +280,15 @@ namespace LORLALIN
             }
             else if (!String.IsNullOrEmpty(stringValue))
             {
-                // Unlike ToBoolean, "1" and "0" are not in this list, so they give defaultValue
-                // here.
                 switch (stringValue.ToLower())
                 {
+                    case "1":
                     case "yes":
                     case "on":
                     case "true":
                         returns = true;
                         break;
+                    case "0":
                     case "no":
                     case "off":
                     case "false":

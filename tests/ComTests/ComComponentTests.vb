@@ -210,7 +210,8 @@ Public Class ComComponentTests
     Public Sub MessagesAreRelayed()
         Catalogue.SendMsg(7)
         Catalogue.SendStringToClient(1, "hello")
+        Catalogue.SendStringToClient(1, Nothing)
         Catalogue.clsCentroMin_MsgClose("bye")
-        Assert.Equal({"MsgStatus 7", "MsgString 105 hello"}, Events)
+        Assert.Equal({"MsgStatus 7", "MsgString 105 hello", "MsgString 105 "}, Events)
     End Sub
 End Class

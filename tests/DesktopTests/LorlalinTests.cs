@@ -37,7 +37,8 @@ namespace DesktopTests
             Assert.True(SafeConvert.ToBoolean("yes"));
             Assert.True(SafeConvert.ToBoolean(" yes", true));
             Assert.False(SafeConvert.ToBoolean("0", true));
-            Assert.Null(SafeConvert.ToNullableBoolean("1"));
+            Assert.True(SafeConvert.ToNullableBoolean("1"));
+            Assert.False(SafeConvert.ToNullableBoolean("0"));
             Assert.Equal(7, SafeConvert.ToByte(300, 7));
             Assert.Equal(-1, SafeConvert.ToInt32("3.5", -1));
             Assert.Equal(-1, SafeConvert.ToInt32(null, -1));
@@ -79,7 +80,8 @@ namespace DesktopTests
             Assert.True(new DateTime(2024, 4, 1).IsBankHoliday());   // Easter Monday
             Assert.True(new DateTime(2024, 10, 3).IsBankHoliday());
             Assert.False(new DateTime(2024, 4, 2).IsBankHoliday());
-            Assert.Throws<InvalidOperationException>(() => new DateTime(2040, 1, 2).IsBankHoliday());
+            Assert.False(new DateTime(2040, 1, 2).IsBankHoliday());
+            Assert.True(new DateTime(2040, 3, 30).IsBankHoliday());  // Good Friday, beyond the table
         }
 
         private class Prompter : ConsoleProgram
@@ -92,7 +94,9 @@ namespace DesktopTests
                 try
                 {
                     SaySingle("{0}", new string('a', 50) + new string('b', 50));
-                    Fail(new InvalidOperationException("broken"));
+                    Fail(new InvalidOperationException("broken {cart}"));
+                    SaySingle("{0}", "cart {42}");
+                    FailSingle(new InvalidOperationException("{x}"));
                     answer = AskLine("Name");
                 }
                 finally
@@ -112,8 +116,7 @@ namespace DesktopTests
             Assert.StartsWith("aaaa", lines[0]);
             Assert.EndsWith("bbbb", lines[0]);
             Assert.Contains("...", lines[0]);
-            Assert.Equal("broken", lines[1]);
-            Assert.Equal("Name > ", lines[2]);
+            Assert.Equal(new[] { "broken {cart}", "cart {42}", "{x}", "Name > " }, lines.Skip(1).Take(4));
             Assert.Equal("Jane", answer);
         }
 
@@ -152,6 +155,9 @@ namespace DesktopTests
             Assert.Equal("Golf", cars.Rows[0]["Label"]);
             Assert.Null(new Car[0].ToDataTable());
             Assert.Throws<ArgumentException>(() => new[] { new Row() }.ToDataTable());
+            var renamed = new[] { new Row { Id = 5 } }.ToDataTable(realFieldNames: new Dictionary<string, string> { { "Count", "Amount" } });
+            Assert.Equal(typeof(int), renamed.Columns["Amount"].DataType);
+            Assert.Equal(DBNull.Value, renamed.Rows[0]["Amount"]);
 
             Assert.Equal("1,2", new[] { 1, 2 }.ToCommaSeparatedString());
             Assert.True(IEnumerableExtender.IsNullOrEmpty(null));

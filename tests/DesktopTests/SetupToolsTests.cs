@@ -3,7 +3,6 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
-using System.Threading;
 using Microsoft.Win32;
 using Xunit;
 
@@ -108,7 +107,6 @@ namespace DesktopTests
             Assert.False(File.Exists(shortcut));
             var removed = Path.Combine(_dir, "run/removed");
             Func<string[]> records = () => Directory.Exists(removed) ? Directory.GetFiles(removed).Select(File.ReadAllText).ToArray() : new string[0];
-            for (var i = 0; i < 100 && records().Length < 5; i++) Thread.Sleep(100);
             Assert.Equal(new[] { "{22BA2BC3-D4AB-45CD-A447-FA6466DB7FE6}", "{2C4CC258-BDE0-4399-B6CB-FAB9ECEDB2D6}", "{7E2E21A3-94F3-46BE-B993-F8312A6EFC14}",
                                  "{B2EF0CA3-791E-4311-A630-1EDED3035D34}", "{F8095EAF-1B53-4EBE-B658-858F207F958C}" },
                          records().Select(x => x.Split(' ')[1]).OrderBy(x => x));

@@ -164,7 +164,11 @@ namespace LORLALIN.Extension
 
         public static bool IsBankHoliday(this DateTime dateTime)
         {
-            DateTime easter = _easters.Single(d => d.Year == dateTime.Year);
+            DateTime easter = _easters.SingleOrDefault(d => d.Year == dateTime.Year);
+            if (easter == default(DateTime))
+            {
+                easter = GetEasterSunday(dateTime.Year);
+            }
 
             DateTime goodFriday = easter.AddDays(-2);
             DateTime easterMonday = easter.AddDays(1);
@@ -183,6 +187,19 @@ namespace LORLALIN.Extension
                 dateTime.Month == easterMonday.Month && dateTime.Day == easterMonday.Day ||
                 dateTime.Month == mayDay.Month && dateTime.Day == mayDay.Day ||
                 dateTime.Month == xmasDay.Month && dateTime.Day == xmasDay.Day;
+        }
+
+        /// <summary>
+        /// Easter Sunday of the Gregorian calendar, for the years that the table above leaves out.
+        /// </summary>
+        private static DateTime GetEasterSunday(int year)
+        {
+            int a = year % 19, b = year / 100, c = year % 100, g = (b - (b + 8) / 25 + 1) / 3;
+            int h = (19 * a + b - b / 4 - g + 15) % 30;
+            int l = (32 + 2 * (b % 4) + 2 * (c / 4) - h - c % 4) % 7;
+            int m = (a + 11 * h + 22 * l) / 451;
+            int month = (h + l - 7 * m + 114) / 31;
+            return new DateTime(year, month, (h + l - 7 * m + 114) % 31 + 1);
         }
 
         public static string ToYearMonthString(this DateTime? date)

@@ -30,7 +30,7 @@ namespace LORLALIN.Extension
                     {
                         if (realFieldNames[prop.Name] != null)
                         {
-                            result.Columns.Add(realFieldNames[prop.Name], prop.PropertyType);
+                            result.Columns.Add(realFieldNames[prop.Name], Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType);
                         }
                     }
                     else
@@ -79,7 +79,7 @@ namespace LORLALIN.Extension
                         {
                             if (realFieldNames[prop.Name] != null)
                             {
-                                newRow[realFieldNames[prop.Name]] = prop.GetValue(item, null);
+                                newRow[realFieldNames[prop.Name]] = prop.GetValue(item, null) ?? DBNull.Value;
                             }
                         }
                         else

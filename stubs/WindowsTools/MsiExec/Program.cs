@@ -1,10 +1,13 @@
 // Stand-in for the Windows Installer's MsiExec.exe (Windows-only). It takes
 // "/X{product code} /qn /norestart", records the product as removed (a file named by its code in
-// the folder "removed" beside itself, so that uninstalls running at once do not collide) and
-// prints it; any other command line is refused with exit code 1639 (invalid command line).
+// the folder "removed" beside itself) and prints it; any other command line is refused with exit
+// code 1639 (invalid command line). Like Windows Installer it runs one installation at a time: while
+// one is running (a lock file beside itself, held for the 200 ms an uninstall takes here), another
+// start ends with 1618 (another installation is already in progress) and records nothing.
 using System;
 using System.IO;
 using System.Linq;
+using System.Threading;
 
 internal static class Program
 {
@@ -16,10 +19,24 @@ internal static class Program
             Console.WriteLine("MsiExec: invalid command line: " + string.Join(" ", args));
             return 1639;
         }
-        var line = "removed " + remove.Substring(2) + (args.Contains("/qn") ? " quietly" : "") + (args.Contains("/norestart") ? " without restart" : "");
-        var removed = Directory.CreateDirectory(Path.Combine(Beside(), "removed"));
-        File.WriteAllText(Path.Combine(removed.FullName, remove.Substring(2)), line + Environment.NewLine);
-        Console.WriteLine(line);
+        FileStream running;
+        try
+        {
+            running = new FileStream(Path.Combine(Beside(), "MsiExec.running"), FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose);
+        }
+        catch (IOException)
+        {
+            Console.WriteLine("MsiExec: another installation is already in progress");
+            return 1618;
+        }
+        using (running)
+        {
+            Thread.Sleep(200);
+            var line = "removed " + remove.Substring(2) + (args.Contains("/qn") ? " quietly" : "") + (args.Contains("/norestart") ? " without restart" : "");
+            var removed = Directory.CreateDirectory(Path.Combine(Beside(), "removed"));
+            File.WriteAllText(Path.Combine(removed.FullName, remove.Substring(2)), line + Environment.NewLine);
+            Console.WriteLine(line);
+        }
         return 0;
     }
 

@@ -11,7 +11,7 @@ namespace LORLALIN.Security.Cryptography
     public sealed class Asymmetric
     {
         /// <summary>
-        /// Each call creates a new provider, and it is never disposed here.
+        /// Each call creates a new provider, which the caller disposes.
         /// </summary>
         private static RSACryptoServiceProvider CreateProvider()
         {
@@ -26,13 +26,14 @@ namespace LORLALIN.Security.Cryptography
         public static void CreateKeyPair(out string publicKey, out string privateKey)
         {
             // Create a new RSA algorithm and key 
-            var key = RSA.Create();
-
-            // Extract the public and private keys in XML format
-            publicKey = key.ToXmlString(false);
-            // The XML with true includes the private parameters, so this string holds the whole
-            // key pair.
-            privateKey = key.ToXmlString(true);
+            using (var key = RSA.Create())
+            {
+                // Extract the public and private keys in XML format
+                publicKey = key.ToXmlString(false);
+                // The XML with true includes the private parameters, so this string holds the whole
+                // key pair.
+                privateKey = key.ToXmlString(true);
+            }
         }
 
         /// <summary>
@@ -43,12 +44,14 @@ namespace LORLALIN.Security.Cryptography
         /// <returns>Output encrypted data.</returns>
         public static byte[] Encrypt(byte[] input, string publicKeyXml)
         {
-            var key = CreateProvider();
-            key.FromXmlString(publicKeyXml);
-            // Passing true selects OAEP padding with SHA-1; the input must be shorter than the key
-            // size minus 42 bytes, which is 214 bytes for a 2048-bit key, otherwise
-            // CryptographicException is thrown.
-            return key.Encrypt(input, true);
+            using (var key = CreateProvider())
+            {
+                key.FromXmlString(publicKeyXml);
+                // Passing true selects OAEP padding with SHA-1; the input must be shorter than the key
+                // size minus 42 bytes, which is 214 bytes for a 2048-bit key, otherwise
+                // CryptographicException is thrown.
+                return key.Encrypt(input, true);
+            }
         }
 
         /// <summary>
@@ -68,11 +71,13 @@ namespace LORLALIN.Security.Cryptography
         /// <returns>Output decrypted data.</returns>
         public static byte[] Decrypt(byte[] input, string privateKeyXml)
         {
-            var key = CreateProvider();
-            key.FromXmlString(privateKeyXml);
-            // This must match the OAEP setting used in Encrypt; a wrong key or corrupted data
-            // throws CryptographicException.
-            return key.Decrypt(input, true);
+            using (var key = CreateProvider())
+            {
+                key.FromXmlString(privateKeyXml);
+                // This must match the OAEP setting used in Encrypt; a wrong key or corrupted data
+                // throws CryptographicException.
+                return key.Decrypt(input, true);
+            }
         }
 
         public static string DecryptString(byte[] input, string privateKeyXml) =>

@@ -52,22 +52,34 @@ namespace LORLALIN.Security.Cryptography
 
         public static byte[] MakeIV(string input, Algorithm algorithm = Algorithm.Rijndael)
         {
-            return MakeKeyOrIV(input, GetAlgorithm(algorithm).LegalBlockSizes[0].MinSize / 8);
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            {
+                return MakeKeyOrIV(input, cryptoService.LegalBlockSizes[0].MinSize / 8);
+            }
         }
 
         public static byte[] MakeIV(byte[] input, Algorithm algorithm = Algorithm.Rijndael)
         {
-            return MakeKeyOrIV(input, GetAlgorithm(algorithm).LegalBlockSizes[0].MinSize / 8);
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            {
+                return MakeKeyOrIV(input, cryptoService.LegalBlockSizes[0].MinSize / 8);
+            }
         }
 
         public static byte[] MakeKey(string input, Algorithm algorithm = Algorithm.Rijndael)
         {
-            return MakeKeyOrIV(input, GetAlgorithm(algorithm).LegalKeySizes[0].MaxSize / 8);
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            {
+                return MakeKeyOrIV(input, cryptoService.LegalKeySizes[0].MaxSize / 8);
+            }
         }
 
         public static byte[] MakeKey(byte[] input, Algorithm algorithm = Algorithm.Rijndael)
         {
-            return MakeKeyOrIV(input, GetAlgorithm(algorithm).LegalKeySizes[0].MaxSize / 8);
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            {
+                return MakeKeyOrIV(input, cryptoService.LegalKeySizes[0].MaxSize / 8);
+            }
         }
 
         public static byte[] MakeKeyOrIV(string input, int targetLength)
@@ -125,15 +137,17 @@ namespace LORLALIN.Security.Cryptography
 
         public static void Encrypt(Stream inputStream, Stream outputStream, byte[] key, byte[] iv, Algorithm algorithm = Algorithm.Rijndael)
         {
-            SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm);
-            CryptoStream stream = new CryptoStream(outputStream, cryptoService.CreateEncryptor(key, iv), CryptoStreamMode.Write);
-            byte[] buffer = new byte[0x8000];
-            int num;
-            while ((num = inputStream.Read(buffer, 0, 0x8000)) > 0)
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            using (ICryptoTransform transform = cryptoService.CreateEncryptor(key, iv))
+            using (CryptoStream stream = new CryptoStream(outputStream, transform, CryptoStreamMode.Write))
             {
-                stream.Write(buffer, 0, num);
+                byte[] buffer = new byte[0x8000];
+                int num;
+                while ((num = inputStream.Read(buffer, 0, 0x8000)) > 0)
+                {
+                    stream.Write(buffer, 0, num);
+                }
             }
-            stream.Close();
         }
 
         public static byte[] Encrypt(string input, string key, string iv, Algorithm algorithm = Algorithm.Rijndael)
@@ -158,15 +172,17 @@ namespace LORLALIN.Security.Cryptography
 
         public static void Decrypt(Stream inputStream, Stream outputStream, byte[] key, byte[] iv, Algorithm algorithm = Algorithm.Rijndael)
         {
-            SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm);
-            CryptoStream stream = new CryptoStream(inputStream, cryptoService.CreateDecryptor(key, iv), CryptoStreamMode.Read);
-            byte[] buffer = new byte[0x8000];
-            int num;
-            while ((num = stream.Read(buffer, 0, 0x8000)) > 0)
+            using (SymmetricAlgorithm cryptoService = GetAlgorithm(algorithm))
+            using (ICryptoTransform transform = cryptoService.CreateDecryptor(key, iv))
+            using (CryptoStream stream = new CryptoStream(inputStream, transform, CryptoStreamMode.Read))
             {
-                outputStream.Write(buffer, 0, num);
+                byte[] buffer = new byte[0x8000];
+                int num;
+                while ((num = stream.Read(buffer, 0, 0x8000)) > 0)
+                {
+                    outputStream.Write(buffer, 0, num);
+                }
             }
-            stream.Close();
         }
 
         public static byte[] Decrypt(byte[] input, byte[] key, byte[] iv, Algorithm algorithm = Algorithm.Rijndael)
