@@ -70,6 +70,7 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             // next one starts.
             logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
+            regAsm.Dispose();
 
             // The same start info is reused. The executable path is quoted because it may contain
             // spaces, and the executable unregisters itself through /unregserver.
@@ -80,6 +81,7 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             logs.AppendLine(psInfo.Arguments);
             logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
+            regAsm.Dispose();
 
             psInfo.FileName = "\"" + Path.Combine(cedPath, @"Programm\CEDComWrapper.exe") + "\"";
             psInfo.Arguments = "/unregserver";
@@ -88,6 +90,7 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             logs.AppendLine(psInfo.Arguments);
             logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
+            regAsm.Dispose();
 
             // Unlike the online helpers, this method writes its log only to the console and not to
             // logfile.txt.
@@ -111,6 +114,7 @@ namespace TelleVio.Desktop.Setup.Instrumentation
 
                 if (File.Exists(Path.Combine(pathProg, @"Programm\Net.exe")))
                 {
+                    regKey.Close();
                     return pathProg;
                 }
 
@@ -136,6 +140,7 @@ namespace TelleVio.Desktop.Setup.Instrumentation
 
                 if (File.Exists(Path.Combine(pathProg, @"Programm\Net.exe")))
                 {
+                    regKey.Close();
                     return pathProg;
                 }
 

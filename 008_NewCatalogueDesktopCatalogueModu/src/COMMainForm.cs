@@ -22,13 +22,17 @@ namespace NewCatalogue.Desktop.CatalogueModule
         }
 
         /// <summary>
-        /// Closing is always cancelled and the form only hidden, so the view and its browser
-        /// survive; ending it takes disposal or application exit.
+        /// Closing by the user is cancelled and the form only hidden, so the view and its browser
+        /// survive; disposal, application exit and Windows shutdown end it.
         /// </summary>
-        protected override void OnClosing(System.ComponentModel.CancelEventArgs e)
+        protected override void OnFormClosing(FormClosingEventArgs e)
         {
-            Hide();
-            e.Cancel = true;
+            if (e.CloseReason == CloseReason.UserClosing)
+            {
+                Hide();
+                e.Cancel = true;
+            }
+            base.OnFormClosing(e);
         }
 
         #region Windows Form Designer generated code

@@ -208,6 +208,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
             if (_splashScreen != null)
             {
                 _urlLoadCompleted = false;
+                _receivedHeadersCount = 0;
                 _splashScreen.Show();
                 TimerHideSplashScreen.Start();
             }

@@ -364,28 +364,30 @@ namespace NewCatalogue.Desktop.CatalogueModule
         {
             try
             {
-                WebClient client = new WebClient();
-                // With the proxy disabled, no proxy is assigned and the WebClient keeps its
-                // default proxy setting.
-                if (proxySettings.UseProxyServer)
+                using (WebClient client = new WebClient())
                 {
-                    WebProxy proxy = new WebProxy();
-                    proxy.Address = proxySettings.BuildProxyServerURI();
-                    if (proxySettings.AuthenticationRequired)
+                    // With the proxy disabled, no proxy is assigned and the WebClient keeps its
+                    // default proxy setting.
+                    if (proxySettings.UseProxyServer)
                     {
-                        // Default credentials are turned off so that only the entered user name
-                        // and password are sent to the proxy.
-                        proxy.UseDefaultCredentials = false;
-                        proxy.Credentials = new NetworkCredential(proxySettings.UserName, proxySettings.Password);
+                        WebProxy proxy = new WebProxy();
+                        proxy.Address = proxySettings.BuildProxyServerURI();
+                        if (proxySettings.AuthenticationRequired)
+                        {
+                            // Default credentials are turned off so that only the entered user name
+                            // and password are sent to the proxy.
+                            proxy.UseDefaultCredentials = false;
+                            proxy.Credentials = new NetworkCredential(proxySettings.UserName, proxySettings.Password);
+                        }
+                        client.Proxy = proxy;
                     }
-                    client.Proxy = proxy;
-                }
 
-                // A connection counts as working only if the test address returns a non-empty
-                // body. Any exception, such as a timeout, a proxy refusal or a bad address, yields
-                // false.
-                var response = client.DownloadString(_configuration.TestConnectionAddress);
-                return !string.IsNullOrEmpty(response);
+                    // A connection counts as working only if the test address returns a non-empty
+                    // body. Any exception, such as a timeout, a proxy refusal or a bad address, yields
+                    // false.
+                    var response = client.DownloadString(_configuration.TestConnectionAddress);
+                    return !string.IsNullOrEmpty(response);
+                }
             }
             catch (Exception)
             {

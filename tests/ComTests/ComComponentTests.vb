@@ -92,6 +92,13 @@ Public Class ComComponentTests
         ' the page, still loaded, does not report itself ready again: each later start is announced
         Assert.Equal({"ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "ApplicationStarted", "MsgStatus 101",
                       "ApplicationClosed", "MsgStatus 100", "ApplicationStarted", "MsgStatus 101", "ApplicationClosed", "MsgStatus 100", "MsgStatus 102"}, Events)
+
+        ' the workshop program's exit is not held up by the hidden window
+        Catalogue.StartApplication()
+        Dim ending As New System.ComponentModel.CancelEventArgs()
+        Application.Exit(ending)
+        Assert.False(ending.Cancel)
+        Assert.True(MainForm().IsDisposed)
     End Sub
 
     <Fact>

@@ -233,6 +233,29 @@ namespace DesktopTests
             Assert.DoesNotContain("s3cret", stored);
         }
 
+        /// <summary>Releases the preferences file that the test holds once a failure is logged.</summary>
+        private class ReleasingLogger : ILogger
+        {
+            public Stream Held;
+            public void LogMessage(string message) { Held?.Dispose(); Held = null; }
+            public void LogException(string calledFunction, Exception exception) { }
+            public void LogFunctionCall(string callingClass, string calledFunction, string callingParameters) { }
+        }
+
+        [Fact]
+        public void APreferencesFileThatCannotBeReadIsNotOverwritten()
+        {
+            var path = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "UserPreferences.xml");
+            var logger = new ReleasingLogger();
+            var preferences = new XmlUserPreferencesProvider(path, logger);
+            preferences.SaveSingleUserPreference("ProxySettings", "proxy");
+            logger.Held = new FileStream(path, FileMode.Open, FileAccess.ReadWrite, FileShare.None);
+            preferences.SaveSingleUserPreference("UserCredentials", "login");
+            Assert.Equal("proxy", preferences.GetSinglePreferenceValue("ProxySettings"));
+            preferences.SaveSingleUserPreference("UserCredentials", "login");
+            Assert.Equal(new[] { "proxy", "login" }, preferences.GetUserPreferences().Values);
+        }
+
         [Fact]
         public void LoginIsCapturedSavedOnTheCatalogueAndFilledInAgain()
         {

@@ -96,22 +96,24 @@ namespace NewCatalogue.Desktop.CatalogueModule.Updates
         {
             if (_updateConfig == null)
             {
-                WebClient client = new WebClient();
-                if (_proxySettings != null && _proxySettings.UseProxyServer)
+                using (WebClient client = new WebClient())
                 {
-                    WebProxy webProxy = new WebProxy();
-                    webProxy.Address = _proxySettings.BuildProxyServerURI();
-
-                    if (_proxySettings.AuthenticationRequired)
+                    if (_proxySettings != null && _proxySettings.UseProxyServer)
                     {
-                        webProxy.UseDefaultCredentials = false;
-                        webProxy.Credentials = new NetworkCredential(_proxySettings.UserName, _proxySettings.Password);
-                    }
-                    client.Proxy = webProxy;
-                }
+                        WebProxy webProxy = new WebProxy();
+                        webProxy.Address = _proxySettings.BuildProxyServerURI();
 
-                string json = client.DownloadString(_versionFileUrl);
-                _updateConfig = (UpdateConfig)JsonConvert.DeserializeObject(json, typeof(UpdateConfig));
+                        if (_proxySettings.AuthenticationRequired)
+                        {
+                            webProxy.UseDefaultCredentials = false;
+                            webProxy.Credentials = new NetworkCredential(_proxySettings.UserName, _proxySettings.Password);
+                        }
+                        client.Proxy = webProxy;
+                    }
+
+                    string json = client.DownloadString(_versionFileUrl);
+                    _updateConfig = (UpdateConfig)JsonConvert.DeserializeObject(json, typeof(UpdateConfig));
+                }
             }
 
             return _updateConfig;

@@ -37,7 +37,11 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Logging
             }
             finally
             {
-                _locker.ReleaseWriterLock();
+                // A wait that timed out holds no lock to release.
+                if (_locker.IsWriterLockHeld)
+                {
+                    _locker.ReleaseWriterLock();
+                }
             }
         }
 
@@ -55,13 +59,17 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Logging
 ";
                 File.AppendAllText(_logFilePath, delimiter);
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-                throw new ApplicationException("Unable to log all the incoming messages", exception);
+                throw new ApplicationException("Unable to log all the incoming messages", ex);
             }
             finally
             {
-                _locker.ReleaseWriterLock();
+                // A wait that timed out holds no lock to release.
+                if (_locker.IsWriterLockHeld)
+                {
+                    _locker.ReleaseWriterLock();
+                }
             }
         }
 

@@ -36,9 +36,9 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InternalUr
             {
                 _logger.LogException("GetInternalUrlsWhitelist", ex);
             }
-            // If the downloaded body is the JSON literal null, DeserializeObject returns null
-            // without throwing, and that null is returned here in place of the defaults.
-            return internalUrlsWhitelist;
+            // An empty body or the JSON literal null deserialises to null without throwing: the
+            // defaults stay.
+            return internalUrlsWhitelist ?? defaultInternalUrlsWhiteList;
         }
 
         #endregion

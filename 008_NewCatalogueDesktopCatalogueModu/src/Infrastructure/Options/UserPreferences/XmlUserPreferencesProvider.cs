@@ -13,6 +13,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.UserPrefer
     {
         private string _userPreferencesPath;
         private ILogger _logger;
+        private bool _fileUnreadable;
 
         public XmlUserPreferencesProvider(string userPreferencesPath, ILogger logger)
         {
@@ -40,6 +41,11 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.UserPrefer
         public void SaveSingleUserPreference(string name, string value)
         {
             Dictionary<string, string> userPreferences = GetUserPreferences();
+            if (_fileUnreadable)
+            {
+                _logger.LogMessage("UserPreferences not saved, its file could not be read: " + _userPreferencesPath);
+                return;
+            }
             if (userPreferences.Keys.Contains(name))
             {
                 userPreferences[name] = value;
@@ -62,6 +68,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.UserPrefer
         private XmlSettingsContainer LoadLocalSettingsFromFile(string localSettingsFile)
         {
             XmlSettingsContainer localSettings = new XmlSettingsContainer();
+            _fileUnreadable = false;
 
             if (File.Exists(localSettingsFile))
             {
@@ -86,6 +93,9 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.UserPrefer
                 }
                 catch (Exception exception)
                 {
+                    // A file that is there but could not be read (locked, no access) holds settings
+                    // that a save of the empty set would lose; one that is no settings XML is replaced.
+                    _fileUnreadable = exception is IOException || exception is UnauthorizedAccessException;
                     _logger.LogMessage("Unable to access UserPreferences file: " + localSettingsFile);
                     _logger.LogException(nameof(LoadLocalSettingsFromFile), exception);
                 }
