@@ -94,7 +94,7 @@ namespace DesktopTests
         [Fact]
         public void ConsoleInstallerRemovesTheOldProductsAndTheShortcut()
         {
-            var exe = Copy(Built("001_NewCatalogueDesktopSetupConsoleI/src", "NewCatalogue.Desktop.Setup.ConsoleInstaller.exe"), "run/installer.exe");
+            var exe = Copy(Built("NewCatalogue.Desktop.Setup.ConsoleInstaller", "NewCatalogue.Desktop.Setup.ConsoleInstaller.exe"), "run/installer.exe");
             Copy(Built("stubs/WindowsTools/MsiExec", "MsiExec.exe"), "run/MsiExec.exe");
             Copy(Path.Combine(Root, "stubs/WindowsTools/shell32/bin/libshell32.so"), "run/libshell32.so");
             var shortcut = Path.Combine(_dir, "startmenu/Programs/TalnoVia.online Desktop Edition/Information & support.lnk");

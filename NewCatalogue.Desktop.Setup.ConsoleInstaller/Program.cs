@@ -16,14 +16,14 @@ namespace NewCatalogue.Desktop.Setup.ConsoleInstaller
 
         static void Main(string[] args)
         {
-            UnistallVersion("{22BA2BC3-D4AB-45CD-A447-FA6466DB7FE6}");
-            UnistallVersion("{2C4CC258-BDE0-4399-B6CB-FAB9ECEDB2D6}");
-            UnistallVersion("{7E2E21A3-94F3-46BE-B993-F8312A6EFC14}");
-            UnistallVersion("{B2EF0CA3-791E-4311-A630-1EDED3035D34}");
-            UnistallVersion("{F8095EAF-1B53-4EBE-B658-858F207F958C}");
+            UninstallVersion("{22BA2BC3-D4AB-45CD-A447-FA6466DB7FE6}");
+            UninstallVersion("{2C4CC258-BDE0-4399-B6CB-FAB9ECEDB2D6}");
+            UninstallVersion("{7E2E21A3-94F3-46BE-B993-F8312A6EFC14}");
+            UninstallVersion("{B2EF0CA3-791E-4311-A630-1EDED3035D34}");
+            UninstallVersion("{F8095EAF-1B53-4EBE-B658-858F207F958C}");
         }
 
-        static void UnistallVersion(string productCode)
+        static void UninstallVersion(string productCode)
         {
             string arguments = "/X" + productCode + " /qn /norestart";
             // Any exception, including a missing MsiExec, is swallowed so one failed product code
@@ -51,10 +51,10 @@ namespace NewCatalogue.Desktop.Setup.ConsoleInstaller
             SHGetSpecialFolderPath(IntPtr.Zero, path, CSIDL_COMMON_STARTMENU, false);
 
             // The returned path has no trailing separator, so a backslash is prefixed.
-            string settingFilePath = path + @"\Programs\TalnoVia.online Desktop Edition\Information & support.lnk";
-            if (File.Exists(settingFilePath))
+            string shortcutPath = path + @"\Programs\TalnoVia.online Desktop Edition\Information & support.lnk";
+            if (File.Exists(shortcutPath))
             {
-                File.Delete(settingFilePath);
+                File.Delete(shortcutPath);
             }
         }
     }
