@@ -308,7 +308,7 @@ Imports NewCatalogue.Desktop.Interfaces
         ' Exactly one manager call is made. The extended setter is used only when the XML contains
         ' extended parameters.
         If COMParameters.ExtendedParameters IsNot Nothing Then
-            Dim exPar As Interfaces.DataStructures.ExtendedParameters = dm.MapComTExtendedParametersToExtendedParameters(COMParameters.ExtendedParameters)
+            Dim exPar As Interfaces.DataStructures.ExtendedParameters = dm.MapComExtendedParametersToExtendedParameters(COMParameters.ExtendedParameters)
             GetCatalogueManager.SetExtendedInterfaceData(interfaceData, exPar)
         Else
             GetCatalogueManager.SetInterfaceData(interfaceData)

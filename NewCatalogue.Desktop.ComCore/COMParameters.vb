@@ -45,7 +45,7 @@ Partial Public Class COMParameters
     Public Property Finanziert As String
     Public Property Modelljahr As String
     ''' <summary>
-    ''' Im Rückgabe Dokuemnt false, im Anfrage Dokument true,
+    ''' Im Rückgabe Dokument false, im Anfrage Dokument true,
     ''' wenn der Bestand nicht aktualisiert werden soll
     '''</summary>
     Public Property NoStockUpdate As Boolean

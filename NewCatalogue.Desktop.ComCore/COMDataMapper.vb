@@ -69,7 +69,7 @@ Public Class COMDataMapper
         }
     End Function
 
-    Public Function MapComTExtendedParametersToExtendedParameters(input As ComExtendedParameters) As ExtendedParameters
+    Public Function MapComExtendedParametersToExtendedParameters(input As ComExtendedParameters) As ExtendedParameters
         Return New ExtendedParameters With {.externalCartId = input.ExternalCartId}
     End Function
 
