@@ -152,7 +152,7 @@ namespace DesktopTests
         [Fact]
         public void ShellStartsAndLoadsTheCatalogue()
         {
-            var start = new ProcessStartInfo("mono", "TelleVio.Desktop.Shell.exe") { WorkingDirectory = SetupToolsTests.Built("003_TelleVioDesktopShell/src", ""), UseShellExecute = false, RedirectStandardOutput = true };
+            var start = new ProcessStartInfo("mono", "TelleVio.Desktop.Shell.exe") { WorkingDirectory = SetupToolsTests.Built("TelleVio.Desktop.Shell", ""), UseShellExecute = false, RedirectStandardOutput = true };
             while (Server.Requested.TryDequeue(out _)) { }
             using (var process = Process.Start(start))
             {
