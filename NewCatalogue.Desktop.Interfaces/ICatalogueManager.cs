@@ -27,12 +27,12 @@ namespace NewCatalogue.Desktop.Interfaces
 
         List<KindOfWorkSettings> KindOfWork();
 
-        void SetInterfaceData(NewCatalogue.Desktop.Interfaces.DataStructures.InterfaceData data);
+        void SetInterfaceData(InterfaceData data);
 
         /// <summary>
         /// Same as SetInterfaceData plus the extended parameters such as an external cart id.
         /// </summary>
-        void SetExtendedInterfaceData(NewCatalogue.Desktop.Interfaces.DataStructures.InterfaceData data, NewCatalogue.Desktop.Interfaces.DataStructures.ExtendedParameters extendedParameters);
+        void SetExtendedInterfaceData(InterfaceData data, ExtendedParameters extendedParameters);
 
         void SetKBA(string KBA);
 
