@@ -70,7 +70,7 @@ namespace DesktopTests
 
         private string InstallInstrumentation()
         {
-            var exe = Copy(Built("005_TelleVioDesktopSetupInstrumentat/src", "TelleVio.Desktop.Setup.Instrumentation.exe"), "setup/TelleVio.Desktop.Setup.Instrumentation.exe");
+            var exe = Copy(Built("TelleVio.Desktop.Setup.Instrumentation", "TelleVio.Desktop.Setup.Instrumentation.exe"), "setup/TelleVio.Desktop.Setup.Instrumentation.exe");
             Copy(Built("stubs/WindowsTools/RegAsm", "RegAsm.exe"), "Framework/v4.0.30319/RegAsm.exe");
             SelfRegisteringServer("setup", "NCCom1Wrapper.exe");
             SelfRegisteringServer("setup", "NCCom2Wrapper.exe");

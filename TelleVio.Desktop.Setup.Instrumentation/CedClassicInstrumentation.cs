@@ -63,34 +63,34 @@ namespace TelleVio.Desktop.Setup.Instrumentation
                 UseShellExecute = false,
                 RedirectStandardOutput = true
             };
-            Process regAsm = Process.Start(psInfo);
+            Process process = Process.Start(psInfo);
             logs.AppendLine(psInfo.FileName);
             logs.AppendLine(psInfo.Arguments);
             // ReadToEnd blocks until the child closes its stdout, so each step finishes before the
             // next one starts.
-            logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
+            logs.AppendLine(process.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
-            regAsm.Dispose();
+            process.Dispose();
 
             // The same start info is reused. The executable path is quoted because it may contain
             // spaces, and the executable unregisters itself through /unregserver.
             psInfo.FileName = "\"" + Path.Combine(cedPath, @"Programm\prjkatalogax.exe") + "\"";
             psInfo.Arguments = "/unregserver";
-            regAsm = Process.Start(psInfo);
+            process = Process.Start(psInfo);
             logs.AppendLine(psInfo.FileName);
             logs.AppendLine(psInfo.Arguments);
-            logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
+            logs.AppendLine(process.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
-            regAsm.Dispose();
+            process.Dispose();
 
             psInfo.FileName = "\"" + Path.Combine(cedPath, @"Programm\CEDComWrapper.exe") + "\"";
             psInfo.Arguments = "/unregserver";
-            regAsm = Process.Start(psInfo);
+            process = Process.Start(psInfo);
             logs.AppendLine(psInfo.FileName);
             logs.AppendLine(psInfo.Arguments);
-            logs.AppendLine(regAsm.StandardOutput.ReadToEnd());
+            logs.AppendLine(process.StandardOutput.ReadToEnd());
             logs.AppendLine("".PadRight(40, '-'));
-            regAsm.Dispose();
+            process.Dispose();
 
             // Unlike the online helpers, this method writes its log only to the console and not to
             // logfile.txt.

@@ -54,12 +54,12 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             // The DLL name contains spaces, so the argument must stay quoted.
             psInfo.Arguments = "/register /codebase \"" + Path.Combine(cedOnlinePath, "TalnoVia.online Desktop Edition Com.dll") + "\"";
             psInfo.CreateNoWindow = true;
-            psInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
+            psInfo.WindowStyle = ProcessWindowStyle.Hidden;
             psInfo.UseShellExecute = false;
             psInfo.RedirectStandardOutput = true;
             // Each process is disposed after its output has been drained. Reading stdout to the
             // end waits for the child to close its output, which keeps the steps sequential.
-            using (Process regAsm = System.Diagnostics.Process.Start(psInfo))
+            using (Process regAsm = Process.Start(psInfo))
             {
                 logs.AppendLine(psInfo.FileName);
                 logs.AppendLine(psInfo.Arguments);
@@ -134,10 +134,10 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             psInfo.FileName = regAsmPath;
             psInfo.Arguments = "/unregister \"" + Path.Combine(cedOnlinePath, "TalnoVia.online Desktop Edition Com.dll") + "\"";
             psInfo.CreateNoWindow = true;
-            psInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
+            psInfo.WindowStyle = ProcessWindowStyle.Hidden;
             psInfo.UseShellExecute = false;
             psInfo.RedirectStandardOutput = true;
-            using (Process regAsm = System.Diagnostics.Process.Start(psInfo))
+            using (Process regAsm = Process.Start(psInfo))
             {
                 logs.AppendLine(psInfo.FileName);
                 logs.AppendLine(psInfo.Arguments);
@@ -209,10 +209,10 @@ namespace TelleVio.Desktop.Setup.Instrumentation
             psInfo.FileName = regAsmPath;
             psInfo.Arguments = "/unregister \"" + Path.Combine(cedOnlinePath, "NewCatalogue.Desktop.Com.dll") + "\"";
             psInfo.CreateNoWindow = true;
-            psInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
+            psInfo.WindowStyle = ProcessWindowStyle.Hidden;
             psInfo.UseShellExecute = false;
             psInfo.RedirectStandardOutput = true;
-            using (Process regAsm = System.Diagnostics.Process.Start(psInfo))
+            using (Process regAsm = Process.Start(psInfo))
             {
                 logs.AppendLine(psInfo.FileName);
                 logs.AppendLine(psInfo.Arguments);
