@@ -155,7 +155,7 @@ Imports NewCatalogue.Desktop.Interfaces
                 FunctionCallLogger("COM1 Function: SendCommand", "lComm: 0")
                 GetCatalogueManager().SetButtonVisibility(False)
             Case 1
-                'display butto
+                'display button
                 FunctionCallLogger("COM1 Function: SendCommand", "lComm: 1")
                 GetCatalogueManager().SetButtonVisibility(True)
             Case 2
