@@ -44,7 +44,7 @@ namespace LORLALIN
         /// <summary>
         /// Initialized new instance of class DatePart.
         /// </summary>
-        /// <param name="value">intial string value with format YYYYMMDD.</param>
+        /// <param name="value">initial string value with format YYYYMMDD.</param>
         public DatePart(string value)
         {
             // Only the length is checked. Any other length, including null or empty input, leaves

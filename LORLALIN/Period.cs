@@ -79,12 +79,12 @@ namespace LORLALIN
             {
                 if (Until == null)
                 {
-                    // If From is N/A (null) and Untul also N/A (null)
+                    // If From is N/A (null) and Until also N/A (null)
                     result = "";
                 }
                 else
                 {
-                    // If From is N/A (null) but Untul exists
+                    // If From is N/A (null) but Until exists
                     result = "-" + Until.ToString();
                 }
             }
@@ -92,12 +92,12 @@ namespace LORLALIN
             {
                 if (Until == null)
                 {
-                    // If From is exists and Untul is N/A (null)
+                    // If From is exists and Until is N/A (null)
                     result = From.ToString() + "-";
                 }
                 else
                 {
-                    // If From is exists and Untul also exists
+                    // If From is exists and Until also exists
                     result = From.ToString() + "-" + Until.ToString();
                 }
             }

@@ -172,8 +172,8 @@ namespace LORLALIN.Extension
 
             DateTime goodFriday = easter.AddDays(-2);
             DateTime easterMonday = easter.AddDays(1);
-            DateTime mayDay = easter.AddDays(39);
-            DateTime xmasDay = easter.AddDays(50);
+            DateTime ascensionDay = easter.AddDays(39);
+            DateTime whitMonday = easter.AddDays(50);
 
             return
                 dateTime.DayOfWeek == DayOfWeek.Saturday ||
@@ -185,8 +185,8 @@ namespace LORLALIN.Extension
                 dateTime.Month == 12 && dateTime.Day == 26 ||
                 dateTime.Month == goodFriday.Month && dateTime.Day == goodFriday.Day ||
                 dateTime.Month == easterMonday.Month && dateTime.Day == easterMonday.Day ||
-                dateTime.Month == mayDay.Month && dateTime.Day == mayDay.Day ||
-                dateTime.Month == xmasDay.Month && dateTime.Day == xmasDay.Day;
+                dateTime.Month == ascensionDay.Month && dateTime.Day == ascensionDay.Day ||
+                dateTime.Month == whitMonday.Month && dateTime.Day == whitMonday.Day;
         }
 
         /// <summary>

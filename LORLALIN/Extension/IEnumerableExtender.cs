@@ -108,12 +108,12 @@ namespace LORLALIN.Extension
             }
 
             var recordType = enumerable.First().GetType();
-            var tableAttibute = recordType.GetCustomAttributes(false).Where(r => r is TableAttribute).Select(r => (TableAttribute)r).FirstOrDefault();
-            if (tableAttibute == null)
+            var tableAttribute = recordType.GetCustomAttributes(false).Where(r => r is TableAttribute).Select(r => (TableAttribute)r).FirstOrDefault();
+            if (tableAttribute == null)
             {
                 throw new ArgumentException("Enumerable type is not a LINQ table.");
             }
-            var table = new DataTable(tableAttibute.Name);
+            var table = new DataTable(tableAttribute.Name);
 
             var attributeMap = new Dictionary<string, string>();
             var keys = new List<DataColumn>();

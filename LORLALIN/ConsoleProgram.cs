@@ -169,7 +169,7 @@ namespace LORLALIN
         /// <summary>
         /// To ask the user about something.
         /// </summary>
-        /// <param name="question">The questino.</param>
+        /// <param name="question">The question.</param>
         /// <param name="allowedChars">The allowed chars for the answer.</param>
         /// <returns>The answer.</returns>
         protected static char Ask(string question, char[] allowedChars = null)
@@ -211,7 +211,7 @@ namespace LORLALIN
         /// <summary>
         /// To ask the user about something and the answer is string.
         /// </summary>
-        /// <param name="question">The questino.</param>
+        /// <param name="question">The question.</param>
         /// <returns>The answer (string).</returns>
         protected static string AskLine(string question)
         {

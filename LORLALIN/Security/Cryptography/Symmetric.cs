@@ -21,33 +21,33 @@ namespace LORLALIN.Security.Cryptography
 
         public static SymmetricAlgorithm GetAlgorithm(Algorithm algorithm = Algorithm.Rijndael)
         {
-            SymmetricAlgorithm algorithm2;
+            SymmetricAlgorithm symmetricAlgorithm;
             switch (algorithm)
             {
                 case Algorithm.Aes:
-                    algorithm2 = Aes.Create();
+                    symmetricAlgorithm = Aes.Create();
                     break;
 
                 case Algorithm.DES:
-                    algorithm2 = DES.Create();
+                    symmetricAlgorithm = DES.Create();
                     break;
 
                 case Algorithm.RC2:
-                    algorithm2 = RC2.Create();
+                    symmetricAlgorithm = RC2.Create();
                     break;
 
                 case Algorithm.Rijndael:
-                    algorithm2 = Rijndael.Create();
+                    symmetricAlgorithm = Rijndael.Create();
                     break;
 
                 case Algorithm.TripleDES:
-                    algorithm2 = TripleDES.Create();
+                    symmetricAlgorithm = TripleDES.Create();
                     break;
 
                 default:
                     throw new ArgumentOutOfRangeException("algorithm");
             }
-            return algorithm2;
+            return symmetricAlgorithm;
         }
 
         public static byte[] MakeIV(string input, Algorithm algorithm = Algorithm.Rijndael)
@@ -97,11 +97,11 @@ namespace LORLALIN.Security.Cryptography
             {
                 throw new ArgumentException("input length may not be zero");
             }
-            int num = 0;
+            int index = 0;
             List<byte> list = new List<byte>(input);
             while (list.Count < targetLength)
             {
-                list.Add(list[num++]);
+                list.Add(list[index++]);
             }
             while (list.Count > targetLength)
             {
@@ -141,11 +141,11 @@ namespace LORLALIN.Security.Cryptography
             using (ICryptoTransform transform = cryptoService.CreateEncryptor(key, iv))
             using (CryptoStream stream = new CryptoStream(outputStream, transform, CryptoStreamMode.Write))
             {
-                byte[] buffer = new byte[0x8000];
-                int num;
-                while ((num = inputStream.Read(buffer, 0, 0x8000)) > 0)
+                byte[] buffer = new byte[BufferSize];
+                int bytesRead;
+                while ((bytesRead = inputStream.Read(buffer, 0, BufferSize)) > 0)
                 {
-                    stream.Write(buffer, 0, num);
+                    stream.Write(buffer, 0, bytesRead);
                 }
             }
         }
@@ -176,11 +176,11 @@ namespace LORLALIN.Security.Cryptography
             using (ICryptoTransform transform = cryptoService.CreateDecryptor(key, iv))
             using (CryptoStream stream = new CryptoStream(inputStream, transform, CryptoStreamMode.Read))
             {
-                byte[] buffer = new byte[0x8000];
-                int num;
-                while ((num = stream.Read(buffer, 0, 0x8000)) > 0)
+                byte[] buffer = new byte[BufferSize];
+                int bytesRead;
+                while ((bytesRead = stream.Read(buffer, 0, BufferSize)) > 0)
                 {
-                    outputStream.Write(buffer, 0, num);
+                    outputStream.Write(buffer, 0, bytesRead);
                 }
             }
         }
