@@ -193,7 +193,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
             NewCatalogueView.SetupEORuntime(proxySettings, cacheFolderManager.GetCacheFolderForCurrentlyPublishedVersion());
             if (Settings.Default.DeleteOldCacheFoldersOnStartup)
             {
-                cacheFolderManager.DeleteUpOldCacheFolders();
+                cacheFolderManager.DeleteOldCacheFolders();
             }
 
             var defaultInternalWhitelist = JsonConvert.DeserializeObject<List<string>>(Settings.Default.DefaultInternalUrlsWhiteList);

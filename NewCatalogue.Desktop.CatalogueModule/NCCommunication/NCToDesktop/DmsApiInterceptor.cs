@@ -67,10 +67,10 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.NCToDesktop
                 var requestBytes = new List<byte>();
                 request.PostData.ToList().ForEach((x) =>
                 {
-                    requestBytes.AddRange((byte[])x.Data);
+                    requestBytes.AddRange(x.Data);
                 });
 
-                var input = JsonConvert.DeserializeObject<Tin>(System.Text.Encoding.UTF8.GetString(requestBytes.ToArray(), 0, requestBytes.Count));
+                var input = JsonConvert.DeserializeObject<Tin>(Encoding.UTF8.GetString(requestBytes.ToArray(), 0, requestBytes.Count));
 
                 _interceptorDelegate.Invoke(input);
             }
@@ -110,7 +110,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.NCToDesktop
                 PostDataItem postDataItem = request.PostData.First();
                 input = JsonConvert.DeserializeObject<Tin>(Encoding.UTF8.GetString(postDataItem.Data, 0, postDataItem.DataLength));
 
-                Tout output = (Tout)_interceptorDelegate.Invoke(input);
+                Tout output = _interceptorDelegate.Invoke(input);
                 const string contentType = "application/json;charset=utf-8";
 
                 response.ContentType = contentType;
@@ -151,7 +151,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.NCToDesktop
         {
             try
             {
-                Tout output = (Tout)_interceptorDelegate.Invoke();
+                Tout output = _interceptorDelegate.Invoke();
                 const string contentType = "application/json;charset=utf-8";
 
                 response.ContentType = contentType;

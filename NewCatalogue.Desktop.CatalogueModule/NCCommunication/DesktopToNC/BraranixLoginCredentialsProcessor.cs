@@ -91,8 +91,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.DesktopToNC
 
         private bool MatchesNewCatalogUrl(string input)
         {
-            bool result = !string.IsNullOrEmpty(input) && input.Contains("desktopApplicationMode");
-            return result;
+            return !string.IsNullOrEmpty(input) && input.Contains("desktopApplicationMode");
         }
 
         private string GetParameterValue(string parameter)
@@ -104,7 +103,6 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.DesktopToNC
 
         private void ExecuteJavaScript(string scriptToExecute, WebView webView)
         {
-            JSObject cartJsObject = webView.GetDOMWindow();
             webView.EvalScript(scriptToExecute);
         }
     }

@@ -87,17 +87,17 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.InterfaceS
         /// </summary>
         private string TargetLocation()
         {
-            string t = Path.Combine(
+            string targetDir = Path.Combine(
                 System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal),
                 Settings.Default.VCAT500Subdirectory
                 );
 
-            if (!Directory.Exists(t))
+            if (!Directory.Exists(targetDir))
             {
-                Directory.CreateDirectory(t);
+                Directory.CreateDirectory(targetDir);
             }
 
-            return t;
+            return targetDir;
         }
 
         #endregion

@@ -10,25 +10,24 @@ namespace NewCatalogue.Desktop.CatalogueModule.VCAT500
     {
         public string GetVCAT500String(ProcessContent ncProcessContent, InterfaceSettingsModel interfaceSettingsModel)
         {
-            var VCat500Formatter = new VCAT500Formatter();
             StringBuilder vcat500StringBuilder = new StringBuilder();
 
             foreach (var article in ncProcessContent.ArticlePositions)
             {
-                vcat500StringBuilder.AppendLine(VCat500Formatter.GetVCAT500Article(article));
+                vcat500StringBuilder.AppendLine(GetVCAT500Article(article));
             }
 
             foreach (var work in ncProcessContent.WorkPositions)
             {
                 if (work.Quantity.Amount > 0 || interfaceSettingsModel.VKAT500Settings.TransferZeroValues)
                 {
-                    vcat500StringBuilder.AppendLine(VCat500Formatter.GetVCAT500Work(work));
+                    vcat500StringBuilder.AppendLine(GetVCAT500Work(work));
                 }
             }
 
             foreach (var text in ncProcessContent.TextPositions)
             {
-                vcat500StringBuilder.AppendLine(VCat500Formatter.GetVCAT500Text(text.Text));
+                vcat500StringBuilder.AppendLine(GetVCAT500Text(text.Text));
             }
 
             return vcat500StringBuilder.ToString();

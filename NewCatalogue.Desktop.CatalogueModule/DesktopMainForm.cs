@@ -65,7 +65,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
             _vcat500Exporter = new VCAT500Exporter(interfaceSettings, Properties.Settings.Default.LogFilePath);   
 
             //proxy settings 
-            var proxySettings = (new ProxySettingsManager(userPreferencesProvider, encryptionProvider).GetProxySettings());
+            var proxySettings = new ProxySettingsManager(userPreferencesProvider, encryptionProvider).GetProxySettings();
             
             //get either the cache path at the catalogue as last seen or overwrite it with the published one
             //the desktop app should not be pointed to some intermediate published version after the release happened - it would seem
@@ -92,7 +92,7 @@ namespace NewCatalogue.Desktop.CatalogueModule
             {
                 // Old folders are removed only after the current one is chosen, so the folder in
                 // use is never among them.
-                cacheFolderManager.DeleteUpOldCacheFolders();
+                cacheFolderManager.DeleteOldCacheFolders();
             }
 
             //create the bridge for NG7

@@ -114,8 +114,8 @@ namespace NewCatalogue.Desktop.CatalogueModule
             // side effect.
             if (string.IsNullOrEmpty(vkat500SettingPathFolderBrowser.SelectedPath))
             {
-                string hkl = System.IO.Path.Combine(this.TargetLocation(), Properties.Settings.Default.VCAT500FilePath);
-                vkat500SettingPathFolderBrowser.SelectedPath = hkl;
+                string defaultPath = System.IO.Path.Combine(this.TargetLocation(), Properties.Settings.Default.VCAT500FilePath);
+                vkat500SettingPathFolderBrowser.SelectedPath = defaultPath;
             }
 
 

@@ -29,7 +29,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.NCPublishe
                 char[] invalidFileNameChars = Path.GetInvalidFileNameChars();
                 version = string.Join("", _publishedNCVersion.Split(invalidFileNameChars));
             }
-            return System.IO.Path.Combine(GetGlobalCacheFolder(), version);
+            return Path.Combine(GetGlobalCacheFolder(), version);
         }
 
         public void EnsureGlobalCacheFolderExists()
@@ -41,7 +41,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Options.NCPublishe
             }
         }
 
-        public void DeleteUpOldCacheFolders()
+        public void DeleteOldCacheFolders()
         {
             string globalCacheFolder = GetGlobalCacheFolder();
             string currentNCVersionCacheFolder = GetCacheFolderForCurrentlyPublishedVersion();

@@ -24,10 +24,10 @@ namespace NewCatalogue.Desktop.CatalogueModule.NCCommunication.DesktopToNC
         
         private object ExecuteJavaScriptFunction(string functionDescription, object data)
         {
-            JSObject cartJsObject = _webView.GetDOMWindow();
+            JSObject window = _webView.GetDOMWindow();
             JSFunction scriptToBeExecutedFunction = (JSFunction)_webView.EvalScript(functionDescription);
             var serializedValue = JsonConvert.SerializeObject(data);
-            return scriptToBeExecutedFunction.Invoke(cartJsObject, new List<object>() { serializedValue, "*"}.ToArray());
+            return scriptToBeExecutedFunction.Invoke(window, new List<object>() { serializedValue, "*"}.ToArray());
         }
 
         public void OnApplicationStarted()
