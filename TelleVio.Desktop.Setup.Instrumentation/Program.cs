@@ -14,8 +14,8 @@ namespace TelleVio.Desktop.Setup.Instrumentation
                 // The marker is appended without a newline, so it runs directly into the previous
                 // log content.
                 File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "logfile.txt"), "uninstallation");
-                CedOnlineInstrumentation o = new CedOnlineInstrumentation();
-                o.UnregisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
+                CedOnlineInstrumentation online = new CedOnlineInstrumentation();
+                online.UnregisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
             }
             else
             {
@@ -24,29 +24,29 @@ namespace TelleVio.Desktop.Setup.Instrumentation
                 File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "logfile.txt"), "installation");
 
                 // unregister all components to ensure a clear state
-                CedClassicInstrumentation c = new CedClassicInstrumentation();
+                CedClassicInstrumentation classic = new CedClassicInstrumentation();
                 // The classic steps run only when an installation was found, because "" means no
                 // usable path.
-                string cedOld = c.CEDSmartClientInstallationPath();
+                string cedOld = classic.CEDSmartClientInstallationPath();
                 if (cedOld != "")
                 {
-                    c.UnregisterOldCEDComs(cedOld);
+                    classic.UnregisterOldCEDComs(cedOld);
                 }
 
-                string cedOldOffline = c.CEDOfflineInstallationPath();
+                string cedOldOffline = classic.CEDOfflineInstallationPath();
                 if (cedOldOffline != "")
                 {
-                    c.UnregisterOldCEDComs(cedOldOffline);
+                    classic.UnregisterOldCEDComs(cedOldOffline);
                 }
 
-                CedOnlineInstrumentation o = new CedOnlineInstrumentation();
+                CedOnlineInstrumentation online = new CedOnlineInstrumentation();
                 // Both online unregistrations run before registering. An exception in any step
                 // aborts the rest, including registration.
-                o.UnregisterNewCatalogueComs(AppDomain.CurrentDomain.BaseDirectory);
-                o.UnregisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
+                online.UnregisterNewCatalogueComs(AppDomain.CurrentDomain.BaseDirectory);
+                online.UnregisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
 
                 // register the components
-                o.RegisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
+                online.RegisterCedOnlineComs(AppDomain.CurrentDomain.BaseDirectory);
             }
         }
     }
