@@ -19,11 +19,11 @@ namespace LORLALIN.Security.Cryptography
         {
             // MD5 and SHA-256 give 16-byte and 32-byte digests; ComputeHash throws on null input.
             var hash = MD5.Create();
-            var source = hash.ComputeHash(input);
+            var result = hash.ComputeHash(input);
             // The disposal only happens on success; if ComputeHash throws, the algorithm is left
             // undisposed.
             hash.Dispose();
-            return source;
+            return result;
         }
 
         /// <summary>
@@ -74,10 +74,10 @@ namespace LORLALIN.Security.Cryptography
         public static byte[] GetSHA256Hash(byte[] input)
         {
             var hash = new SHA256Managed();
-            var source = hash.ComputeHash(input);
+            var result = hash.ComputeHash(input);
             // Clear releases the algorithm's resources; the returned array is unaffected.
             hash.Clear();
-            return source;
+            return result;
         }
 
         /// <summary>
