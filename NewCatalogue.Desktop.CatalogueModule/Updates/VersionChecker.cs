@@ -35,7 +35,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Updates
         /// <returns>Version String</returns>
         private string GetProductVersion()
         {
-            System.Reflection.Assembly executingAssembly = System.Reflection.Assembly.GetExecutingAssembly();
+            Assembly executingAssembly = Assembly.GetExecutingAssembly();
             var customAttribute =
                    (AssemblyFileVersionAttribute)Attribute.GetCustomAttribute(executingAssembly, typeof(AssemblyFileVersionAttribute), false);
 

@@ -4,8 +4,7 @@ namespace NewCatalogue.Desktop.CatalogueModule.Infrastructure.Encryption
     {
         public static AESEncryptionProvider GetAESEncryptionProvider()
         {
-            AESEncryptionProvider aesEncryptionProvider = new AESEncryptionProvider("ENCRYPTION_KEY_PLACEHOLDER");
-            return aesEncryptionProvider;
+            return new AESEncryptionProvider("ENCRYPTION_KEY_PLACEHOLDER");
         }
     }
 }
